@@ -617,9 +617,9 @@ Module CHART
                     ' from spectrum 2.
                     Dim DataTypeStr As String
                     Select Case gSpectra(2).SpectraType
-                        Case EUMspectratype.eReflectance
+                        Case SPECTRADATATYPE.eReflectance
                             DataTypeStr = "(Reflectance)"
-                        Case EUMspectratype.eRawData
+                        Case SPECTRADATATYPE.eRaw
                             DataTypeStr = "(Raw Data)"
                         Case Else
                             DataTypeStr = "(Reference)"

@@ -700,6 +700,13 @@ Module MATHUTIL
         End If
 
     End Sub
+    ''' <summary>
+    ''' Copies the settings of slot aFrom (points, limits, type, integration time ...) to slot aTo;
+    ''' the data arrays are left alone.
+    ''' </summary>
+    Public Sub CopySpectraTypeExcludeData(ByVal aFrom As Short, ByVal aTo As Short)
+        gSpectra(aTo) = gSpectra(aFrom)
+    End Sub
     Public Sub ProcessMathFiles()
         Dim ValStr As String
         Dim NumChar As Short

@@ -282,7 +282,7 @@ Partial Class MDIForm1
     '
     'MainMenu1
     '
-    Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuFile, Me.MenuScans, Me.MenuView, Me.MenuIndicies, Me.MenuSetup, Me.MenuHelp})
+    Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuFile, Me.MenuScans, Me.MenuView, Me.MenuIndicies, Me.MenuSetup, Me.MenuHelp, Me.ClearMenu})
     '
     'MenuFile
     '
@@ -648,7 +648,7 @@ Partial Class MDIForm1
     '
     'ClearMenu
     '
-    Me.ClearMenu.Index = -1
+    Me.ClearMenu.Index = 6
     Me.ClearMenu.Text = "&Erase"
     '
     'Timer1

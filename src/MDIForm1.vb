@@ -527,15 +527,15 @@ Public Class MDIForm1
         Dim lTimeStart As Double
         ' Busy-waits until the whole-second part of Timer changes, so each cycle starts on a
         ' second boundary. This blocks the UI thread for up to one second.
-        lTimeStart = Int(Timer)
+        lTimeStart = Int(DateAndTime.Timer)
         '     waits till next second before setting l30
-        Do While lTimeStart = Int(Timer)
+        Do While lTimeStart = Int(DateAndTime.Timer)
         Loop
 
-        l30 = Timer
+        l30 = DateAndTime.Timer
       Else
         'fTime is the time in seconds since the 30 second mark
-        fTime = Timer
+        fTime = DateAndTime.Timer
         'check for wrap, midnight
         fTime = fTime - l30
         ' Timer restarts at zero at midnight, so a negative difference gets one day (86400 s)
@@ -1670,7 +1670,7 @@ Public Class MDIForm1
     Dim ports() As String
     Dim port As String
     Try
-      ports = IO.Ports.SerialPort.GetPortNames()
+      ports = Array.FindAll(IO.Ports.SerialPort.GetPortNames(), Function(aName As String) aName.StartsWith("COM"))
       'Sort the ports here, else the user must scroll to the top of list then down.
       Array.Sort(ports)
       If ports.Length > 0 Then
@@ -1697,10 +1697,10 @@ Public Class MDIForm1
         End If
       End If
 
-      ' Example: gnPort 3 gives "COM3". If no entry matches exactly, FindStringExact returns -1
-      ' and nothing is selected.
+      ' Example: gnPort 3 gives "COM3", which finds "COM3" or "COM3:". If no entry starts with it,
+      ' FindString returns -1 and nothing is selected.
       strTemp = Format(gnPort, "COM#")
-      n = SPDlg.cbxComPort.FindStringExact(strTemp)
+      n = SPDlg.cbxComPort.FindString(strTemp)
       SPDlg.cbxComPort.SelectedIndex = n
     Catch ex As Exception
       strLog = String.Format("DoSysParamDlg: error showing ports. Err={0}", ex.Message)

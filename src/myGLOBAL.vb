@@ -197,6 +197,14 @@ Module myGLOBAL 'Globals to use
     Public Const gkEraseMarker As Short = -1, gkRedrawMarker As Short = -2
     'SpectraType Field
     Public Const gkReflectanceSpectra As Short = 1, gkRawSpectra As Short = 2, gkReferenceSpectra As Short = 3
+    ''' <summary>
+    ''' The same values as the SpectraType constants above; 0 means no type chosen yet.
+    ''' </summary>
+    Public Enum SPECTRADATATYPE
+        eReflectance = gkReflectanceSpectra
+        eRaw = gkRawSpectra
+        eReference = gkReferenceSpectra
+    End Enum
     Public gCloseShutter As Short, gZoomOn As Short, gDonotzoom As Short
     'Scan globals
     Public gStampTime As Short, gElapsedTime As Single
