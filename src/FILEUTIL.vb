@@ -702,7 +702,8 @@ EndOfStartupSetup:
     End Sub
 
     ''' <summary>
-    ''' Writes the current scan to gAutoSaveFilePath and appends one line to each active index log.
+    ''' Writes the current scan to gAutoSaveFilePath, the next name of the auto-save series, and
+    ''' appends one line to each active index log.
     ''' </summary>
     Sub SaveAutoScan()
         Dim K, TempWaveA As Short
@@ -710,8 +711,24 @@ EndOfStartupSetup:
         Dim pathname As String
         Dim response As MsgBoxResult
         Dim saveTimer As Boolean
+        Dim ValStr As String
+        Dim NumChar As Short
 
         pathname = "" : aFilename = ""
+
+        'fill in the spaces
+        gAutoSaveIndex = gAutoSaveIndex + 1
+        ' The index is zero-padded to five digits, so 7 gives "00007". A ValStr longer
+        ' than five characters makes New String throw.
+        ValStr = CleanInt(gAutoSaveIndex)
+        NumChar = CShort(Len(ValStr))
+
+        ' Strips one trailing backslash so the join below adds exactly one.
+        If Right(gstrDefaultDataPath, 1) = "\" Then gstrDefaultDataPath = Left(gstrDefaultDataPath, Len(gstrDefaultDataPath) - 1)
+
+        gstrNameOnly = gAutoSaveNamePrefix & New String("0"c, 5 - NumChar) & ValStr & ".spu"
+        gAutoSaveFilePath = gstrDefaultDataPath & "\" & gstrNameOnly
+        gstrNameOnly = "File: " & gstrNameOnly
 
         Dim SW As StreamWriter
         SW = Nothing

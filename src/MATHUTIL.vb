@@ -708,8 +708,6 @@ Module MATHUTIL
         gSpectra(aTo) = gSpectra(aFrom)
     End Sub
     Public Sub ProcessMathFiles()
-        Dim ValStr As String
-        Dim NumChar As Short
         Dim WaveCtr As Short
 
         'Get the third file name
@@ -795,22 +793,6 @@ Module MATHUTIL
                             DoOperation(gRefArray, gRefArray)
                     End Select
             End Select
-
-            If gAutoSaveOn Then
-                'fill in the spaces
-                gAutoSaveIndex = gAutoSaveIndex + 1
-                ' The index is zero-padded to five digits, so 7 gives "00007". A ValStr longer
-                ' than five characters makes New String throw, and the Catch below reports it.
-                ValStr = CleanInt(gAutoSaveIndex)
-                NumChar = CShort(Len(ValStr))
-
-                ' Strips one trailing backslash so the join below adds exactly one.
-                If Right(gstrDefaultDataPath, 1) = "\" Then gstrDefaultDataPath = Left(gstrDefaultDataPath, Len(gstrDefaultDataPath) - 1)
-
-                gstrNameOnly = gAutoSaveNamePrefix & New String("0"c, 5 - NumChar) & ValStr & ".spu"
-                gAutoSaveFilePath = gstrDefaultDataPath & "\" & gstrNameOnly
-                gstrNameOnly = "File: " & gstrNameOnly
-            End If
 
             If gnValidSpectra = -1 Then
 

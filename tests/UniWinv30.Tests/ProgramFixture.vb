@@ -34,6 +34,8 @@ Public Class ProgramFixture
         UIThread.Start()
         Started.WaitOne(60000)
         WaitUntil(Function() Answers.Count = 0)
+        ' View - Controls shows the button panel that some tests press.
+        UI(Sub() MDIForm1.DefInstance.miViewControls.PerformClick())
     End Sub
 
     ''' <summary>
