@@ -15,4 +15,4 @@ trap 'kill $! 2>/dev/null' EXIT
 while [ ! -e COM${port:-2} ]; do sleep 0.1; done
 display=""
 [ -n "$DISPLAY" ] || display="xvfb-run -a -s '-screen 0 1280x1024x24'"
-MONO_IOMAP=all LD_PRELOAD=$root/out/ptyfix.so eval $display mono UniWinv30.exe
+MONO_HELP_VIEWER=${MONO_HELP_VIEWER:-xdg-open} MONO_IOMAP=all LD_PRELOAD=$root/out/ptyfix.so eval $display mono UniWinv30.exe

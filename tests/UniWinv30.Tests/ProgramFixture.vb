@@ -86,6 +86,45 @@ Public Class ProgramFixture
         Next
     End Sub
 
+    ''' <summary>
+    ''' The next open or save file dialog gets aPath typed in and its Open or Save button pressed.
+    ''' </summary>
+    Public Sub AnswerFile(ByVal aPath As String)
+        Answer(Function(f) Controls(f).Exists(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown) AndAlso Not TypeOf f Is SysParamDlg,
+               Sub(f)
+                   Controls(f).Find(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = aPath
+                   CType(Controls(f).Find(Function(c) TypeOf c Is Button AndAlso (c.Text.Contains("Open") OrElse c.Text.Contains("Save"))), Button).PerformClick()
+               End Sub)
+    End Sub
+
+    Private Function Controls(ByVal aParent As Control) As List(Of Control)
+        Dim Result As New List(Of Control)
+        For Each c As Control In aParent.Controls
+            Result.Add(c)
+            Result.AddRange(Controls(c))
+        Next
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' Writes a small .spu file as the program writes them: ten header lines, then wavelength, value
+    ''' and reference, 400 nm on in steps of 10 nm.
+    ''' </summary>
+    Public Function WriteSpu(ByVal aName As String, ByVal aValues() As Single, ByVal aReferences() As Single) As String
+        Dim Text As New Text.StringBuilder
+        For Each Header As String In {"File:       " & aName, "Remarks:    test", "Time:       12/15/2026  10:00:00", "Limits:     400 - 590",
+                                      "Environment:  BattV=12.6", "Minimum:    400.0nm  1", "Maximum:    590.0nm  2", "Integration: 300 ms", "Number Scans: 1"}
+            Text.Append("""" & Header & """" & vbCrLf)
+        Next
+        Text.Append(vbCrLf)
+        For i As Integer = 0 To aValues.Length - 1
+            Text.Append(String.Format("{0}.0 {1}{2} {1}{3}", 400 + 10 * i, vbTab, aValues(i), aReferences(i)) & vbCrLf)
+        Next
+        Dim FullName As String = Path.Combine(Dir, aName)
+        File.WriteAllText(FullName, Text.ToString())
+        Return FullName
+    End Function
+
     Public Sub WaitUntil(ByVal aCondition As Func(Of Boolean), Optional ByVal aSeconds As Integer = 30)
         Dim Deadline As Date = Now.AddSeconds(aSeconds)
         Do Until aCondition()

@@ -1,0 +1,66 @@
+''' <summary>
+''' The File menu's jobs on small .spu files.
+''' </summary>
+<Collection("Program")>
+Public Class FileTests
+    Private ReadOnly P As ProgramFixture
+
+    Public Sub New(ByVal aFixture As ProgramFixture)
+        P = aFixture
+    End Sub
+
+    Private ReadOnly Property Main As MDIForm1
+        Get
+            Return MDIForm1.DefInstance
+        End Get
+    End Property
+
+    Private Function Ramp(ByVal aStart As Single, ByVal aStep As Single) As Single()
+        Dim Values(19) As Single
+        For i As Integer = 0 To 19
+            Values(i) = aStart + aStep * i
+        Next
+        Return Values
+    End Function
+
+    Private Sub ReadData(ByVal aFile As String)
+        P.AnswerFile(aFile)
+        P.UI(Sub() Main.miReadData.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub ReadDataShowsTheFileAndSaveDataWritesItBackTheSame()
+        ReadData(P.WriteSpu("read.spu", Ramp(100, 5), Ramp(200, 0)))
+        Assert.Equal(20S, gSpectra(0).NumPoints)
+        Assert.Equal(115.0F, gDataArray(0, 3))
+        Assert.Equal(200.0F, gRefArray(0, 3))
+        Assert.Equal(590.0F, gSpectra(0).MaxX)
+        Assert.True(gShowSpectra)
+        Dim Saved As String = Path.Combine(P.Dir, "saved.spu")
+        P.AnswerFile(Saved)
+        P.UI(Sub() Main.miSaveData.PerformClick())
+        gDataArray(0, 3) = 0
+        ReadData(Saved)
+        Assert.Equal(20S, gSpectra(0).NumPoints)
+        Assert.Equal(115.0F, gDataArray(0, 3))
+        Assert.Equal(200.0F, gRefArray(0, 19))
+    End Sub
+
+    <Fact>
+    Public Sub ReadDataOfAFileWithoutRowsSaysNoDataFound()
+        ReadData(P.WriteSpu("empty.spu", New Single() {}, New Single() {}))
+        Assert.False(gShowSpectra)
+        Assert.Equal("No data found in file.", gstrUserMsg)
+    End Sub
+
+    <Fact>
+    Public Sub ReadAndOverlayAddsTheFileAsTheNextOverlay()
+        ReadData(P.WriteSpu("first.spu", Ramp(100, 5), Ramp(200, 0)))
+        P.AnswerFile(P.WriteSpu("second.spu", Ramp(300, 1), Ramp(200, 0)))
+        P.UI(Sub() Main.miReadOverlay.PerformClick())
+        Assert.Equal(2S, gNumOverlays)
+        Assert.Equal(1, gnMainViewSpectraNumber)
+        Assert.Equal(303.0F, gDataArray(1, 3))
+        Assert.Equal(115.0F, gDataArray(0, 3))
+    End Sub
+End Class
