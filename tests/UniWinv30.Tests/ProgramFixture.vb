@@ -57,7 +57,7 @@ Public Class ProgramFixture
     End Function
 
     ''' <summary>
-    ''' The next form of type T that opens gets aAction.
+    ''' The next open form of type T gets aAction.
     ''' </summary>
     Public Sub Answer(Of T As Form)(ByVal aAction As Action(Of T))
         Answer(Function(f) TypeOf f Is T, Sub(f) aAction(CType(f, T)))
@@ -70,20 +70,17 @@ Public Class ProgramFixture
     End Sub
 
     Private Sub AnswerOpenForms(ByVal sender As Object, ByVal e As EventArgs)
-        Dim Pending As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
         SyncLock Answers
-            If Answers.Count = 0 Then Exit Sub
-            Pending = Answers(0)
+            For Each Pending In Answers
+                For Each f As Form In Application.OpenForms
+                    If f.Visible AndAlso Pending.Item1(f) Then
+                        Answers.Remove(Pending)
+                        f.BeginInvoke(Pending.Item2, f)
+                        Exit Sub
+                    End If
+                Next
+            Next
         End SyncLock
-        For Each f As Form In Application.OpenForms
-            If f.Visible AndAlso Pending.Item1(f) Then
-                SyncLock Answers
-                    Answers.RemoveAt(0)
-                End SyncLock
-                Pending.Item2.Invoke(f)
-                Exit For
-            End If
-        Next
     End Sub
 
     ''' <summary>
