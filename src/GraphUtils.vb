@@ -647,6 +647,8 @@ Friend Module GraphUtils
     Public Sub MoveMarker(ByRef FormX As Form, ByRef SPCNum As Short, ByRef Inkey As Short, ByRef X As Single)
         Dim PR1 As Pen = New Pen(Color.Black)
         Dim brush2 As Brush = New SolidBrush(Color.Black)
+        ' Called outside the Paint handler, whose Graphics is gone by then, so it draws on its own.
+        gGrfx = pbSpectraChart.CreateGraphics()
 
         ' left or right arrow not used, pick up the next character
         If (Inkey < 33 Or Inkey > 40) And Inkey <> -1 And X <> -1.0# Then Exit Sub

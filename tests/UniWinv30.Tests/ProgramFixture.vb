@@ -122,6 +122,15 @@ Public Class ProgramFixture
         Return FullName
     End Function
 
+    ''' <summary>
+    ''' debuglog.txt as far as the program has written it.
+    ''' </summary>
+    Public Function DebugLog() As String
+        Using Reader As New StreamReader(New FileStream(Path.Combine(Dir, "debuglog.txt"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+            Return Reader.ReadToEnd()
+        End Using
+    End Function
+
     Public Sub WaitUntil(ByVal aCondition As Func(Of Boolean), Optional ByVal aSeconds As Integer = 30)
         Dim Deadline As Date = Now.AddSeconds(aSeconds)
         Do Until aCondition()
