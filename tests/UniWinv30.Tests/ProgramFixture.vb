@@ -18,7 +18,9 @@ Public Class ProgramFixture
     Public Sub New()
         Directory.CreateDirectory(Dir)
         Environment.CurrentDirectory = Dir
-        StartStandIn(2)
+        ' The start command runs the program where its help page is.
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UsScHelp.htm"), Path.Combine(Dir, "UsScHelp.htm"))
+        Socat = StartStandIn(2, Dir)
         ' First start: the welcome message box, then System Parameters, answered with OK.
         Answer(Function(f) f.GetType().Name.Contains("MessageBox"), Sub(f) f.Close())
         Answer(Of SysParamDlg)(Sub(d) d.DialogResult = DialogResult.OK)
@@ -39,14 +41,14 @@ Public Class ProgramFixture
     End Sub
 
     ''' <summary>
-    ''' Links COMn in the working directory to a new stand-in, as the README's start command does.
+    ''' Links COMn in aDir to a new stand-in, as the README's start command does.
     ''' </summary>
-    Public Sub StartStandIn(ByVal aPort As Integer)
-        If Socat IsNot Nothing AndAlso Not Socat.HasExited Then Socat.Kill() : Socat.WaitForExit()
+    Public Function StartStandIn(ByVal aPort As Integer, ByVal aDir As String) As Process
         Dim StandIn As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SpectrometerStandIn.exe")
-        Socat = Process.Start(New ProcessStartInfo("socat", String.Format("PTY,link=COM{0},raw,echo=0 EXEC:""mono {1}""", aPort, StandIn)) With {.UseShellExecute = False, .WorkingDirectory = Dir})
-        WaitUntil(Function() File.Exists(Path.Combine(Dir, "COM" & aPort)))
-    End Sub
+        Dim Result As Process = Process.Start(New ProcessStartInfo("socat", String.Format("PTY,link=COM{0},raw,echo=0 EXEC:""mono {1}""", aPort, StandIn)) With {.UseShellExecute = False, .WorkingDirectory = aDir})
+        WaitUntil(Function() File.Exists(Path.Combine(aDir, "COM" & aPort)))
+        Return Result
+    End Function
 
     Public Sub UI(ByVal aStep As Action)
         MDIForm1.DefInstance.Invoke(aStep)
