@@ -3,17 +3,11 @@
 ''' </summary>
 <Collection("Program")>
 Public Class AcquireTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
-
-    Private ReadOnly Property Main As MDIForm1
-        Get
-            Return MDIForm1.DefInstance
-        End Get
-    End Property
 
     Private Function Peak(ByVal aSPCNum As Short) As Single
         Dim Result As Single = Single.MinValue

@@ -3,10 +3,10 @@
 ''' </summary>
 <Collection("Program")>
 Public Class ExitTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
 
     Private Function XDoTool(ByVal aArguments As String) As String

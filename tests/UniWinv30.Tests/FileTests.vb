@@ -3,25 +3,11 @@
 ''' </summary>
 <Collection("Program")>
 Public Class FileTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
-
-    Private ReadOnly Property Main As MDIForm1
-        Get
-            Return MDIForm1.DefInstance
-        End Get
-    End Property
-
-    Private Function Ramp(ByVal aStart As Single, ByVal aStep As Single) As Single()
-        Dim Values(19) As Single
-        For i As Integer = 0 To 19
-            Values(i) = aStart + aStep * i
-        Next
-        Return Values
-    End Function
 
     Private Sub ReadData(ByVal aFile As String)
         P.AnswerFile(aFile)

@@ -3,17 +3,11 @@
 ''' </summary>
 <Collection("Program")>
 Public Class IndexTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
-
-    Private ReadOnly Property Main As MDIForm1
-        Get
-            Return MDIForm1.DefInstance
-        End Get
-    End Property
 
     ''' <summary>
     ''' Band 1 is 450-500 nm and band 2 600-650 nm; every index uses one or both.

@@ -4,17 +4,11 @@
 ''' </summary>
 <Collection("Program")>
 Public Class SetupTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
-
-    Private ReadOnly Property Main As MDIForm1
-        Get
-            Return MDIForm1.DefInstance
-        End Get
-    End Property
 
     Private Function Ini() As String
         Return File.ReadAllText(Path.Combine(P.Dir, "UnispecIni.ini"))

@@ -1,9 +1,9 @@
 <Collection("Program")>
 Public Class StartTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
 
     <Fact>

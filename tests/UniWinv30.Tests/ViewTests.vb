@@ -5,17 +5,11 @@ Imports System.Reflection
 ''' </summary>
 <Collection("Program")>
 Public Class ViewTests
-    Private ReadOnly P As ProgramFixture
+    Inherits ProgramTest
 
     Public Sub New(ByVal aFixture As ProgramFixture)
-        P = aFixture
+        MyBase.New(aFixture)
     End Sub
-
-    Private ReadOnly Property Main As MDIForm1
-        Get
-            Return MDIForm1.DefInstance
-        End Get
-    End Property
 
     ''' <summary>
     ''' A key or a mouse button as the window gets it.
