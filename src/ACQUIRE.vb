@@ -148,15 +148,11 @@ Module ACQUIRE
         gProcessing = 0
         gnMainViewSpectraNumber = aSPCNum
         gMarkerToView = aSPCNum
-        If aSPCNum = gkRefSPCNum Or aSPCNum = gkDarkSPCNum Then
-            For i = 0 To 255
-                gRefArray(aSPCNum, i) = gDataArray(gkRefSPCNum, i)
-            Next
-        Else
-            If gReferenceFileOn <> 0 Then Reference = ReadReferenceFile()
-            For i = 0 To 255
-                gRefArray(aSPCNum, i) = If(Reference Is Nothing, gDataArray(gkRefSPCNum, i), Reference(i))
-            Next
+        If gReferenceFileOn <> 0 And aSPCNum < gkDarkSPCNum Then Reference = ReadReferenceFile()
+        For i = 0 To 255
+            gRefArray(aSPCNum, i) = If(Reference Is Nothing, gDataArray(gkRefSPCNum, i), Reference(i))
+        Next
+        If aSPCNum < gkDarkSPCNum Then
             gnSPCNum = aSPCNum
             gFormSPCArray(0) = aSPCNum
             CalculateIndexValues()
