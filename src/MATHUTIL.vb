@@ -772,7 +772,7 @@ Module MATHUTIL
                         Case 2
                             DoOperationReflFirstOp(gDataArray, gDataArray)
                         Case Else
-                            DoOperationReflFirstOp(gDataArray, gDataArray)
+                            DoOperationReflFirstOp(gDataArray, gRefArray)
                     End Select
                 Case 2 'rawdataOperand
                     Select Case gSpectra(2).SpectraType
@@ -1110,7 +1110,7 @@ Module MATHUTIL
                     Next WaveCtr
                 End If
                 For WaveCtr = 0 To gSpectra(gnSPCNum).NumPoints - 1
-                    gDataArray(gnSPCNum, WaveCtr) = gTransFormA * gDataArray(1, WaveCtr) + gTransFormB * gDataArray(2, WaveCtr) / gRefArray(2, WaveCtr) + gTransFormC
+                    gDataArray(gnSPCNum, WaveCtr) = gTransFormA * Array1(1, WaveCtr) + gTransFormB * gDataArray(2, WaveCtr) / gRefArray(2, WaveCtr) + gTransFormC
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
                     gRefArray(gnSPCNum, WaveCtr) = 1
                 Next WaveCtr
