@@ -108,8 +108,12 @@ Module ACQUIRE
             Exit Sub
         End If
 
-        If gTime0 = 0 Then gTime0 = DateAndTime.Timer
-        gElapsedTime = DateAndTime.Timer - gTime0
+        If gTime0 = 0 Then
+            gTime0 = DateAndTime.Timer
+            gElapsedTime = 0
+        Else
+            gElapsedTime = DateAndTime.Timer - gTime0
+        End If
         gVoltage = (gPackedByteArray(1025) * 256 + gPackedByteArray(1026)) / 100
         gFlattopped = gPackedByteArray(1027)
         gNexByte = 1
@@ -146,6 +150,7 @@ Module ACQUIRE
         gnValidSpectra = -1
         gShowSpectra = True
         gProcessing = 0
+        gDerivnumber = 0
         gnMainViewSpectraNumber = aSPCNum
         gMarkerToView = aSPCNum
         If gReferenceFileOn <> 0 And aSPCNum < gkDarkSPCNum Then Reference = ReadReferenceFile()

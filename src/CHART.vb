@@ -1154,6 +1154,9 @@ Module CHART
 
 
         If aSPCNum < 8 Then 'remember RSltn and DevMean are not indexes.
+            ' A kinetics view leaves its own slot (10 to 16) as the start; the main chart takes
+            ' its own start back.
+            If gStartSPCNum > 7 Then gStartSPCNum = gMdiform1StartSPCNum
             gMdiform1StartSPCNum = gStartSPCNum
         End If
         ' -1 means no marker spectrum is chosen, so this spectrum is used; it is reset at the end
