@@ -63,6 +63,7 @@ Friend Class BandDefsForm
     End Sub
     Private Sub cbxBands_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbxBands.SelectedIndexChanged
         Dim bandnum As Short
+        If cbxBands.SelectedIndex < 0 Then Exit Sub
         bandnum = CShort(cbxBands.SelectedIndex)
         tbBandStart.Text = CleanSingle(gBandStartArray(bandnum))
         tbBandEnd.Text = CleanSingle(gBandEndArray(bandnum))

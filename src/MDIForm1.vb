@@ -1781,6 +1781,7 @@ Public Class MDIForm1
       WriteIni()
     End If
     Cursor.Current = Cursors.Default
+    SPDlg.Dispose()
 
   End Sub
   Private Sub miViewTS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewTS.Click

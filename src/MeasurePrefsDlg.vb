@@ -121,7 +121,7 @@ Partial Public Class MeasurePrefsDlg
     End Sub
     Private Sub btnExpandRCF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExpandRCF.Click
         Dim fOpenDlg As OpenFileDialog = New OpenFileDialog()
-        fOpenDlg.InitialDirectory = GetDirectoryName(tbRCF.Text)
+        fOpenDlg.InitialDirectory = If(tbRCF.Text = "", gstrDefaultDataPath, GetDirectoryName(tbRCF.Text))
         fOpenDlg.FileName = GetFileName(tbRCF.Text)
         fOpenDlg.Filter = "UniSpec Files (*.spu)|*.spu"
 
