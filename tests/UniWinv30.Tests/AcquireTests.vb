@@ -19,7 +19,10 @@ Public Class AcquireTests
 
     <Fact>
     Public Sub DataScanFillsSlotZeroWithTheInstrumentsCountsAndWavelengths()
+        ' As at the program's start: the first scan starts the clock.
+        gTime0 = 0
         P.UI(Sub() Main.miNextScan.PerformClick())
+        Assert.Equal(0.0F, gElapsedTime)
         Assert.False(gBadConnection)
         Assert.Equal(256S, gSpectra(0).NumPoints)
         Assert.Equal(gInstrumentWavelengths(255), gWaveArray(0, 255))

@@ -92,6 +92,26 @@ Public Class IndexTests
         Next
         Assert.DoesNotContain("Paint:", P.DebugLog())
         P.UI(Sub() Main.miViewRaw.PerformClick())
+        Assert.Equal(0S, gStartSPCNum)
+    End Sub
+
+    <Fact>
+    Public Sub FewerBandsWhileARemovedBandIsSelectedKeepsTheOthers()
+        Dim Err As Exception = Nothing
+        P.Answer(Of BandDefsForm)(Sub(d)
+                                      Try
+                                          d.tbNumBands.Text = "4"
+                                          d.cbxBands.SelectedIndex = 3
+                                          d.tbNumBands.Text = "3"
+                                      Catch ex As Exception
+                                          Err = ex
+                                      End Try
+                                      d.DialogResult = DialogResult.OK
+                                  End Sub)
+        P.UI(Sub() Main.miBandDefs.PerformClick())
+        Assert.Null(Err)
+        Assert.Equal(3S, gIndexVal.NumBands)
+        Assert.Contains("Number Of Bands=3", File.ReadAllText(Path.Combine(P.Dir, "UnispecIni.ini")))
     End Sub
 
     <Fact>

@@ -41,6 +41,12 @@ Public Class ProcessTests
     End Sub
 
     <Fact>
+    Public Sub DivideReflectanceByReferenceDividesTheFirstsReflectanceByTheSecondsReference()
+        TwoFileMath(Function(d) d.rbFile1Reflectance, Function(d) d.rbFile2Reference, Function(d) d.btnMath2Devide)
+        Assert.Equal(115.0F / 200.0F / 50.0F, gDataArray(0, 3), 5)
+    End Sub
+
+    <Fact>
     Public Sub SubtractTwoReferenceFilesSubtractsTheReferences()
         TwoFileMath(Function(d) d.rbFile1Reference, Function(d) d.rbFile2Reference, Function(d) d.btnMath2Subtract)
         Assert.Equal(150.0F, gDataArray(0, 3))
@@ -56,6 +62,18 @@ Public Class ProcessTests
                                   End Sub)
         TwoFileMath(Function(d) d.rbFile1Raw, Function(d) d.rbFile2Raw, Function(d) d.btnMath2Trans)
         Assert.Equal(2 * 115.0F + 1, gDataArray(0, 3))
+    End Sub
+
+    <Fact>
+    Public Sub TransformOfReferenceAndReflectanceTakesTheFirstsReference()
+        P.Answer(Of TransDlgForm)(Sub(d)
+                                      d.ABox.Text = "2"
+                                      d.BBox.Text = "10"
+                                      d.CBox.Text = "0"
+                                      d.btnOK.PerformClick()
+                                  End Sub)
+        TwoFileMath(Function(d) d.rbFile1Reference, Function(d) d.rbFile2Reflectance, Function(d) d.btnMath2Trans)
+        Assert.Equal(2 * 200.0F + 10 * 13.0F / 50.0F, gDataArray(0, 3), 4)
     End Sub
 
     Private Sub AverageFiles(ByVal aStdError As Boolean)
@@ -104,5 +122,17 @@ Public Class ProcessTests
         Assert.Equal(0.5F, gDataArray(0, 10), 4)
         Dim Saved() As String = File.ReadAllLines(Path.Combine(gstrDefaultDataPath, "deriv00001.spu"))
         Assert.Equal(10 + 20, Saved.Length)
+    End Sub
+
+    <Fact>
+    Public Sub DerivativeOfANewScanInTheReflectanceViewIsTheFirstOfThatScan()
+        P.UI(Sub() Main.miReferenceScan.PerformClick())
+        P.UI(Sub() Main.miNextScan.PerformClick())
+        P.UI(Sub() Main.miPDataDerivative.PerformClick())
+        P.UI(Sub() Main.miNextScan.PerformClick())
+        P.UI(Sub() Main.miViewReflectance.PerformClick())
+        P.UI(Sub() Main.miPDataDerivative.PerformClick())
+        Assert.Equal(1S, gDerivnumber)
+        Assert.InRange(gDataArray(0, 100), -0.01F, 0.01F)
     End Sub
 End Class

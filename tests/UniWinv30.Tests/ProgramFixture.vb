@@ -89,7 +89,7 @@ Public Class ProgramFixture
     ''' The next open or save file dialog gets aPath typed in and its Open or Save button pressed.
     ''' </summary>
     Public Sub AnswerFile(ByVal aPath As String)
-        Answer(Function(f) Controls(f).Exists(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown) AndAlso Not TypeOf f Is SysParamDlg,
+        Answer(Function(f) f.GetType().Assembly IsNot GetType(MDIForm1).Assembly AndAlso Controls(f).Exists(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown),
                Sub(f)
                    Controls(f).Find(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = aPath
                    CType(Controls(f).Find(Function(c) TypeOf c Is Button AndAlso (c.Text.Contains("Open") OrElse c.Text.Contains("Save"))), Button).PerformClick()

@@ -19,8 +19,10 @@ Public Class SetupTests
         P.UI(Sub() FILEUTIL.ReadIni())
     End Sub
 
-    Private Sub SystemParameters(ByVal aA As String, ByVal aB As String, ByVal aC As String, ByVal aDarkCorrection As Boolean)
+    Private Function SystemParameters(ByVal aA As String, ByVal aB As String, ByVal aC As String, ByVal aDarkCorrection As Boolean) As SysParamDlg
+        Dim Dialog As SysParamDlg = Nothing
         P.Answer(Of SysParamDlg)(Sub(d)
+                                     Dialog = d
                                      d.tbCoefA.Text = aA
                                      d.tbCoefB.Text = aB
                                      d.tbCoefC.Text = aC
@@ -29,12 +31,14 @@ Public Class SetupTests
                                      d.DialogResult = DialogResult.OK
                                  End Sub)
         P.UI(Sub() Main.miInstrumentParams.PerformClick())
-    End Sub
+        Return Dialog
+    End Function
 
     <Fact>
     Public Sub SystemParametersSetTheWavelengthsBeepAndDarkCorrection()
-        SystemParameters("400", "2", "0", True)
+        Dim Dialog As SysParamDlg = SystemParameters("400", "2", "0", True)
         Try
+            Assert.True(Dialog.IsDisposed)
             Assert.Equal(402.0F, gInstrumentWavelengths(0))
             Assert.Equal(912.0F, gInstrumentWavelengths(255))
             Assert.Equal(0S, gBeepOn)
@@ -106,6 +110,27 @@ Public Class SetupTests
             gReferenceFileOn = 0
             gAutoScaleOnArray(1) = -1
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReferenceFileBrowseWithNoNameStartsInTheDataDirectory()
+        Dim Err As Exception = Nothing
+        Dim Chosen As String = Nothing
+        File.Copy(P.WriteSpu("white.spu", New Single() {1}, New Single() {1}), Path.Combine(gstrDefaultDataPath, "white.spu"), True)
+        P.Answer(Of MeasurePrefsDlg)(Sub(d)
+                                         d.tbRCF.Text = ""
+                                         Try
+                                             d.btnExpandRCF.PerformClick()
+                                         Catch ex As Exception
+                                             Err = ex
+                                         End Try
+                                         Chosen = d.tbRCF.Text
+                                         d.DialogResult = DialogResult.Cancel
+                                     End Sub)
+        P.AnswerFile("white.spu")
+        P.UI(Sub() Main.miMeasurePrefs.PerformClick())
+        Assert.Null(Err)
+        Assert.Equal(Path.Combine(gstrDefaultDataPath, "white.spu"), Chosen)
     End Sub
 
     <Fact>
