@@ -161,16 +161,7 @@ Module ACQUIRE
             gnSPCNum = aSPCNum
             gFormSPCArray(0) = aSPCNum
             CalculateIndexValues()
-            If gAutoSaveOn <> 0 Then
-                If gUserSuppliedName = -1 Then
-                    Dim EnTimer1 As Boolean = MDIForm1.DefInstance.Timer1.Enabled
-                    MDIForm1.DefInstance.Timer1.Enabled = False
-                    SaveFile(gnSPCNum)
-                    MDIForm1.DefInstance.Timer1.Enabled = EnTimer1
-                Else
-                    SaveAutoScan()
-                End If
-            End If
+            If gAutoSaveOn <> 0 Then AutoSaveSpectrum()
         End If
         If gBeepOn <> 0 Then System.Media.SystemSounds.Asterisk.Play()
         pbSpectraChart.Refresh()

@@ -702,6 +702,21 @@ EndOfStartupSetup:
     End Sub
 
     ''' <summary>
+    ''' Saves slot gnSPCNum for auto save: under a name the user picks, with auto scan held while
+    ''' the dialog is open, when gUserSuppliedName is -1, else as the next file of the series.
+    ''' </summary>
+    Sub AutoSaveSpectrum()
+        If gUserSuppliedName = -1 Then
+            Dim EnTimer1 As Boolean = MDIForm1.DefInstance.Timer1.Enabled
+            MDIForm1.DefInstance.Timer1.Enabled = False
+            SaveFile(gnSPCNum)
+            MDIForm1.DefInstance.Timer1.Enabled = EnTimer1
+        Else
+            SaveAutoScan()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Writes the current scan to gAutoSaveFilePath, the next name of the auto-save series, and
     ''' appends one line to each active index log.
     ''' </summary>

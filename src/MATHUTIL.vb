@@ -820,20 +820,8 @@ Module MATHUTIL
                 If gAutoSaveOn Then
 
                     'save the file
-                    If gUserSuppliedName = -1 Then
-                        gAutoSaveIndex = 0
-
-                        'don t double save
-                        Dim EnTimer1 As Boolean = MDIForm1.DefInstance.Timer1.Enabled
-                        MDIForm1.DefInstance.Timer1.Enabled = False
-                        SaveFile(gnSPCNum)
-
-                        MDIForm1.DefInstance.Timer1.Enabled = EnTimer1
-                    Else
-                        SaveAutoScan()
-
-
-                    End If
+                    If gUserSuppliedName = -1 Then gAutoSaveIndex = 0
+                    AutoSaveSpectrum()
 
 
                 End If
