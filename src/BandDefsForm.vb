@@ -109,6 +109,7 @@ SetArraySizes:
             Do Until cbxBands.Items.Count <= 0
                 cbxBands.Items.RemoveAt(0)
             Loop
+            gIndexVal.NumBands = 0
             ReDim Preserve gBandStartArray(gIndexVal.NumBands)
             ReDim Preserve gBandEndArray(gIndexVal.NumBands)
         End If
@@ -141,5 +142,6 @@ SetArraySizes:
         Dim g As Graphics
         g = e.Graphics
         Dim myPen As New Pen(Color.Black)
+        myPen.Dispose()
     End Sub
 End Class

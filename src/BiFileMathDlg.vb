@@ -79,9 +79,8 @@ Partial Public Class BiFileMathDlg
             lFile = System.IO.Path.GetFileName(lDlg.FileName)
             Dim lExt As String
             lExt = System.IO.Path.GetExtension(lDlg.FileName)
-            ' The comparison is case-sensitive, so a name ending in ".SPU" is refused and the text
-            ' box keeps its previous file.
-            If lExt = ".spu" Then
+            ' The comparison ignores case, so a name ending in ".SPU" is taken too.
+            If LCase(lExt) = ".spu" Then
                 Me.tbFile1.Text = lDlg.FileName
             Else
                 MsgBox("Selected file must be of type .spu", MsgBoxStyle.Exclamation, "UniSpec")
@@ -108,7 +107,7 @@ Partial Public Class BiFileMathDlg
             lFile = System.IO.Path.GetFileName(lDlg.FileName)
             Dim lExt As String
             lExt = System.IO.Path.GetExtension(lDlg.FileName)
-            If lExt = ".spu" Then
+            If LCase(lExt) = ".spu" Then
                 Me.tbFile2.Text = lDlg.FileName
             Else
                 MsgBox("Selected file must be of type .spu", MsgBoxStyle.Exclamation, "UniSpec")
@@ -383,6 +382,7 @@ Partial Public Class BiFileMathDlg
 
     End Sub
     Protected Overloads Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         ' Puts the initial focus on the first file's browse button.
         Me.btnMath2Browse1.Focus()
     End Sub

@@ -85,12 +85,13 @@ Module CHART
                 gLowerEle = 0
             End If
             'max
-            If gWaveArray(aSPCNum, gSpectra(aSPCNum).NumPoints - 1) <> MXX Then
+            ' A MaxX at or beyond the last wavelength ends the range at the last element.
+            If gWaveArray(aSPCNum, gSpectra(aSPCNum).NumPoints - 1) > MXX Then
                 '---make a guess at the array location, at the high end of the range
 
-                gUpperEle = (gWaveArray(aSPCNum, gSpectra(aSPCNum).NumPoints - 1) - MXX) /
+                gUpperEle = (MXX - gWaveArray(aSPCNum, 0)) /
                         (gWaveArray(aSPCNum, gSpectra(aSPCNum).NumPoints - 1) - gWaveArray(aSPCNum, 0)) _
-                * gSpectra(aSPCNum).NumPoints
+                * (gSpectra(aSPCNum).NumPoints - 1)
 
                 ' If the guessed element is already above MXX, the search restarts from gLowerEle.
                 If gWaveArray(aSPCNum, gUpperEle) > MXX Then gUpperEle = gLowerEle
@@ -231,8 +232,8 @@ Module CHART
             If Not gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(aSPCNum)) Then
                 ' Manual limits replace the computed grid limits; MinY and MaxY still record the
                 ' data extremes.
-                cMinY = gManScaleMinYArray(MATHUTIL.FormFromSPCNum(gnSPCNum))
-                cMaxY = gManScaleMaxYArray(MATHUTIL.FormFromSPCNum(gnSPCNum))
+                cMinY = gManScaleMinYArray(MATHUTIL.FormFromSPCNum(aSPCNum))
+                cMaxY = gManScaleMaxYArray(MATHUTIL.FormFromSPCNum(aSPCNum))
             End If
 
             If cMaxY <> cMinY Then
@@ -1162,7 +1163,7 @@ Module CHART
         ' -1 means no marker spectrum is chosen, so this spectrum is used; it is reset at the end
         ' of the sub.
         If gMarkerToView = -1 Then gMarkerToView = aSPCNum
-        If gSpectra(aSPCNum).NumPoints = 0 Then Exit Sub
+        If gSpectra(aSPCNum).NumPoints = 0 Then gMarkerToView = -1 : Exit Sub
         Dim ix As Short
         Dim GridmaxY, GridminY, newfactor As Single
         Dim tStartSPCNum As Short
@@ -1214,7 +1215,7 @@ Module CHART
                 If gSpectra(ix).GridMaxY > GridmaxY Then GridmaxY = gSpectra(ix).GridMaxY
 
             Next
-            newfactor = gGridHeight / (GridmaxY - GridminY)
+            If GridmaxY <> GridminY Then newfactor = gGridHeight / (GridmaxY - GridminY) Else newfactor = 0.0001
             For ix = tStartSPCNum To aSPCNum  '--- common scale for all overlays
                 gSpectra(ix).GridMinY = GridminY
                 gSpectra(ix).GridMaxY = GridmaxY

@@ -421,7 +421,7 @@ ReadData:
 
     Sub ReadIni()
         Dim aFI As FileInfo
-        Dim Dummy, J, K, L As Short
+        Dim Dummy, J, L As Short, K As Integer
         Dim SR As StreamReader
         Dim strLine As String = ""
         Dim aStr1, aStr2 As String
@@ -697,7 +697,7 @@ EndOfStartupSetup:
         If gColorOf.CHART_Lines = 0 Then gColorOf.CHART_Lines = 8355711
         If gColorOf.Curve = 0 Then gColorOf.Curve = 16711680 ' &HFF0000
 
-        K = CShort(gColorOf.Text)
+        K = CInt(gColorOf.Text)
 
     End Sub
 
@@ -832,7 +832,7 @@ EndOfStartupSetup:
 
             WriteHeader(gnSPCNum, SW, "")
             For K = 0 To gSpectra(gnSPCNum).NumPoints - 1
-                SW.Write(Format(gWaveArray(gnSPCNum, K), "####.0 "))
+                SW.Write(gWaveArray(gnSPCNum, K).ToString("####.0 ", Globalization.CultureInfo.InvariantCulture))
                 SW.Write(Chr(9)) 'TAB character
                 ' Zero is written as the literal "0. " rather than through the format pattern,
                 ' which is the token ReadFile matches. Processed data keeps five decimals; raw
@@ -840,9 +840,9 @@ EndOfStartupSetup:
                 If gDataArray(gnSPCNum, K) = 0 Then
                     SW.Write("0. ")
                 ElseIf (gProcessing <> 0) Then
-                    SW.Write(Format(gDataArray(gnSPCNum, K), "#####.##### "))
+                    SW.Write(gDataArray(gnSPCNum, K).ToString("#####.##### ", Globalization.CultureInfo.InvariantCulture))
                 Else
-                    SW.Write(Format(gDataArray(gnSPCNum, K), "#####.# "))
+                    SW.Write(gDataArray(gnSPCNum, K).ToString("#####.# ", Globalization.CultureInfo.InvariantCulture))
                 End If
                 SW.Write(Chr(9)) 'TAB character
                 If gRefArray(gnSPCNum, K) = 0 Then
@@ -850,7 +850,7 @@ EndOfStartupSetup:
                 Else
                     ' The last column has no trailing space. ReadFile takes everything after the
                     ' second TAB.
-                    SW.WriteLine(Format(gRefArray(gnSPCNum, K), "#####.#"))
+                    SW.WriteLine(gRefArray(gnSPCNum, K).ToString("#####.#", Globalization.CultureInfo.InvariantCulture))
                 End If
             Next K
         Catch ex As Exception
@@ -953,32 +953,32 @@ EndOfStartupSetup:
             ' Slots 0..7 save their reference column. Slots 8 and 9 write "0. " in its place.
             If aSPCNum < 8 Then
                 For K = 0 To gSpectra(aSPCNum).NumPoints - 1
-                    SW.Write(Format(gWaveArray(aSPCNum, K), "####.0 "))
+                    SW.Write(gWaveArray(aSPCNum, K).ToString("####.0 ", Globalization.CultureInfo.InvariantCulture))
                     SW.Write(Chr(9)) 'TAB character
                     If gDataArray(aSPCNum, K) = 0 Then
                         SW.Write("0. ")
                     ElseIf (gProcessing <> 0) Then
-                        SW.Write(Format(gDataArray(aSPCNum, K), "#####.##### "))
+                        SW.Write(gDataArray(aSPCNum, K).ToString("#####.##### ", Globalization.CultureInfo.InvariantCulture))
                     Else
-                        SW.Write(Format(gDataArray(aSPCNum, K), "#####.# "))
+                        SW.Write(gDataArray(aSPCNum, K).ToString("#####.# ", Globalization.CultureInfo.InvariantCulture))
                     End If
                     SW.Write(Chr(9)) 'TAB character
                     If gRefArray(aSPCNum, K) = 0 Then
                         SW.WriteLine("0. ")
                     Else
-                        SW.WriteLine(Format(gRefArray(aSPCNum, K), "#####.#"))
+                        SW.WriteLine(gRefArray(aSPCNum, K).ToString("#####.#", Globalization.CultureInfo.InvariantCulture))
                     End If
                 Next K
             Else
                 For K = 0 To gSpectra(aSPCNum).NumPoints - 1
-                    SW.Write(Format(gWaveArray(aSPCNum, K), "####.0 "))
+                    SW.Write(gWaveArray(aSPCNum, K).ToString("####.0 ", Globalization.CultureInfo.InvariantCulture))
                     SW.Write(Chr(9)) 'TAB character
                     If gDataArray(aSPCNum, K) = 0 Then
                         SW.Write("0. ")
                     ElseIf (gProcessing <> 0) Then
-                        SW.Write(Format(gDataArray(aSPCNum, K), "#####.##### "))
+                        SW.Write(gDataArray(aSPCNum, K).ToString("#####.##### ", Globalization.CultureInfo.InvariantCulture))
                     Else
-                        SW.Write(Format(gDataArray(aSPCNum, K), "#####.# "))
+                        SW.Write(gDataArray(aSPCNum, K).ToString("#####.# ", Globalization.CultureInfo.InvariantCulture))
                     End If
                     SW.Write(Chr(9)) 'TAB character
                     SW.WriteLine("0. ")

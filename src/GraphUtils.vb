@@ -235,7 +235,7 @@ Friend Module GraphUtils
 
             If MDIForm1.DefInstance.miCalcDiag.Checked = True Then
                 FuncName = "Diagnostic Index"
-                TempData = Integrate(CShort(gIndexVal.Diagnostics - 1), gIndexVal.Diagnostics, SPCNum)
+                TempData = Integrate(CShort(gIndexVal.Diagnostics - 1), EndBand, SPCNum)
 
                 gStartSPCNum = 16
                 ' This chart plots gVoltage, not the integration result.
@@ -651,9 +651,9 @@ Friend Module GraphUtils
         gGrfx = pbSpectraChart.CreateGraphics()
 
         ' left or right arrow not used, pick up the next character
-        If (Inkey < 33 Or Inkey > 40) And Inkey <> -1 And X <> -1.0# Then Exit Sub
+        If (Inkey < 33 Or Inkey > 40) And Inkey <> -1 And X <> -1.0# Then PR1.Dispose() : brush2.Dispose() : Exit Sub
 
-        If gSpectra(SPCNum).NumPoints < 2 Then Exit Sub
+        If gSpectra(SPCNum).NumPoints < 2 Then PR1.Dispose() : brush2.Dispose() : Exit Sub
 
         Dim DataSpacing As Single
         Dim NMPos, OldDatPos, VoltagePixPos, NewVoltagePixPos, CalcWidth As Short
@@ -947,10 +947,10 @@ Friend Module GraphUtils
     End Sub
 
     ''' <summary>
-    ''' Both arguments are ByVal, so the caller's variables are not updated. The rotation is stored
-    ''' only in gFormSPCArray(gnOnFormX).
+    ''' Both arguments are ByRef, so the caller gets the old and new slot. The rotation is also
+    ''' stored in gFormSPCArray(gnOnFormX).
     ''' </summary>
-    Public Sub CalcNewSPCNum(ByVal NewSPCNum As Object, ByVal OldSPCNum As Object)
+    Public Sub CalcNewSPCNum(ByRef NewSPCNum As Object, ByRef OldSPCNum As Object)
         ' rotates the spectral number in the form it is displayed in (0,1,2,3)
         ' checks min and max for overlay chart on the form.
         Dim FormNum As Short
@@ -1000,11 +1000,11 @@ Friend Module GraphUtils
     End Sub
 
     ''' <summary>
-    ''' The passed old and new values are ignored and replaced from gFormSPCArray. The slot steps
+    ''' The passed old and new values are replaced from gFormSPCArray and handed back. The slot steps
     ''' one down and wraps to the maximum when it falls below the minimum. With 11 and 12, 12 goes
     ''' to 11 and 11 goes to 12; with 15 and 15 the slot stays 15.
     ''' </summary>
-    Public Sub RotateSPCNum(ByVal oldspcnum As Object, ByVal newspcnum As Object, ByVal minimumspcnum As Object, ByVal maximumspcnum As Object)
+    Public Sub RotateSPCNum(ByRef oldspcnum As Object, ByRef newspcnum As Object, ByVal minimumspcnum As Object, ByVal maximumspcnum As Object)
         ' rotate spectra num on form if zoomed on other spectra
         oldspcnum = gFormSPCArray(gnOnFormX)
         newspcnum = oldspcnum - 1

@@ -290,13 +290,11 @@ Module MATHUTIL
 
         Intg = IntegrationSum
 
-        ' After the For loop Ctr is WavEnd + 1, so the spacing used in both edge corrections is
-        ' gWaveArray(WavEnd + 2) minus gWaveArray(WavEnd), even for the start edge. Each
-        ' correction takes off the part of an end sample's cell that lies outside the band. With
-        ' spacing 2 and the band start 1 unit above the midpoint below WavSt, 1 / 4 * 2 = 0.5 of
-        ' that sample is removed.
-        Intg = Intg - ((gBandStartArray(BandNumber) - (gWaveArray(SPCNum, WavSt) + gWaveArray(SPCNum, WavSt - 1)) / 2) / (gWaveArray(SPCNum, Ctr + 1) - gWaveArray(SPCNum, Ctr - 1))) * 2 * gDataArray(SPCNum, WavSt)
-        Intg = Intg - (((gWaveArray(SPCNum, WavEnd) + gWaveArray(SPCNum, WavEnd + 1)) / 2 - gBandEndArray(BandNumber)) / (gWaveArray(SPCNum, Ctr + 1) - gWaveArray(SPCNum, Ctr - 1))) * 2 * gDataArray(SPCNum, WavEnd)
+        ' Each edge correction uses the spacing around its own end sample, and takes off the
+        ' part of that sample's cell that lies outside the band. With spacing 2 and the band
+        ' start 1 unit above the midpoint below WavSt, 1 / 4 * 2 = 0.5 of that sample is removed.
+        Intg = Intg - ((gBandStartArray(BandNumber) - (gWaveArray(SPCNum, WavSt) + gWaveArray(SPCNum, WavSt - 1)) / 2) / (gWaveArray(SPCNum, WavSt + 1) - gWaveArray(SPCNum, WavSt - 1))) * 2 * gDataArray(SPCNum, WavSt)
+        Intg = Intg - (((gWaveArray(SPCNum, WavEnd) + gWaveArray(SPCNum, WavEnd + 1)) / 2 - gBandEndArray(BandNumber)) / (gWaveArray(SPCNum, WavEnd + 1) - gWaveArray(SPCNum, WavEnd - 1))) * 2 * gDataArray(SPCNum, WavEnd)
 
         ' The clamps above keep WavEnd >= WavSt, so NumPts is at least 1. AverageVal uses the sum
         ' before the edge corrections.
@@ -334,15 +332,15 @@ Module MATHUTIL
         LogPt = InStr(ValStr, "E") 'check for base-10 log
         If LogPt <> 0 Then
             Start = CShort(Val(Mid(ValStr, LogPt + 1)))
-            ' The scale is 10 ^ (3 - exponent), so 1E-05 gives Y = 10 ^ 8.
-            Y = CSng(10 ^ (3 - Start))
+            ' The scale is 10 ^ (2 - exponent), so 1.234E-05 gives Y = 10 ^ 7 and 1.23E-05.
+            Y = CSng(10 ^ (2 - Start))
             'value is normalized to three significant digits
         Else
             'else find the decimal point and move three more places
             NumChar = CShort(Len(ValStr))
             DecPt = CShort(InStr(ValStr, "."))
             If DecPt = 0 Then
-                DecPt = NumChar
+                DecPt = NumChar + 1
             End If
 
             'moving three significant digits
@@ -358,9 +356,11 @@ Module MATHUTIL
                 End If
             Next CharPos
 
-            ' For 12345, Str gives " 12345" with no point, so DecPt = 6. The third digit is at
-            ' position 4, so Y = 0.01 and the result is 12300. If fewer than three digits are
-            ' found, CharPos ends at NumChar + 1.
+            ' For 12345, Str gives " 12345" with no point, so DecPt = 7, just past the end. The
+            ' third digit is at position 4, one place further from the point than a digit after
+            ' it would be, so Y = 0.01 and the result is 12300; " 123.4" gives Y = 1 and 123. If
+            ' fewer than three digits are found, CharPos ends at NumChar + 1.
+            If CharPos < DecPt Then CharPos += 1
             Y = CSng(10 ^ (CharPos - DecPt))
         End If
 

@@ -380,6 +380,8 @@ Public Class MDIForm1
 
     End If
     Cursor.Current = Cursors.Default
+    myDrawFont.Dispose()
+    myBrush.Dispose()
 
   End Sub
 
@@ -928,19 +930,19 @@ Public Class MDIForm1
   End Sub
 
   ''' <summary>
-  ''' Resets the overlay count and working slot to 0 before reading. gnValidSpectra nonzero is the
-  ''' sign that the file was read; after that the view is forced to raw, since reflectance is
-  ''' recomputed from raw data when painting.
+  ''' Once a file is chosen, resets the overlay count and working slot to 0 before reading.
+  ''' gnValidSpectra nonzero is the sign that the file was read; after that the view is forced to
+  ''' raw, since reflectance is recomputed from raw data when painting.
   ''' </summary>
   Private Sub miReadData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miReadData.Click
-    gNumOverlays = 0
-    gnSPCNum = 0
-    gStartSPCNum = 0
     Dim DLG As New OpenFileDialog()
     DLG.InitialDirectory = gstrDefaultDataPath
     DLG.FileName = gstrDefaultDataFilename
     DLG.Filter = "UniSpec Files (*.spu)|*.spu|All files (*.*)|*.*"
     If DLG.ShowDialog() = Windows.Forms.DialogResult.OK Then
+      gNumOverlays = 0
+      gnSPCNum = 0
+      gStartSPCNum = 0
 
       'handle file name and path.
       gSpectra(gnSPCNum).FileName = DLG.FileName
@@ -1738,7 +1740,8 @@ Public Class MDIForm1
       End Try
 
       'get text, strip off last char which is : and file rest of integer
-      port = SPDlg.cbxComPort.SelectedItem()
+      ' With no port chosen, the current port is kept.
+      port = If(SPDlg.cbxComPort.SelectedItem(), Format(gnPort, "COM#"))
       Dim szCom As String
       Dim snCom As Short
       ' Example: "COM12:" becomes "12". Names with and without the trailing colon both parse.

@@ -187,7 +187,7 @@ Partial Public Class MeasurePrefsDlg
     Private Sub tbMaxY_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbMaxY.Validating
         Try
             Dim temp As Double
-            temp = Val(tbMaxY.Text)
+            temp = CDbl(tbMaxY.Text)
         Catch ex As Exception
             MsgBox("Contents of max scaling must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
         End Try
@@ -195,7 +195,7 @@ Partial Public Class MeasurePrefsDlg
     Private Sub tbMinY_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbMinY.Validating
         Try
             Dim temp As Double
-            temp = Val(tbMinY.Text)
+            temp = CDbl(tbMinY.Text)
         Catch ex As Exception
             MsgBox("Contents of min scaling must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
         End Try
@@ -203,5 +203,6 @@ Partial Public Class MeasurePrefsDlg
     Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         ' Stores the view however the dialog closes, including Cancel and Escape.
         ourLastAutoScaleIndexSelected = cbxView.SelectedIndex
+        MyBase.OnClosed(e)
     End Sub
 End Class

@@ -109,7 +109,7 @@ Public Class MultiFileMathDlg
 	End Sub
 	
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-
+		MyBase.OnLoad(e)
 		btnMFileBrowse.Focus()
 	End Sub
 End Class

@@ -34,9 +34,11 @@ Module PRNTCHRT
 		Dim ScreenMaxX, ScreenMinX, xRange As Single
 		Dim LeftOffset As Single
 		
-		' Skips the division when the spectrum holds no points.
+		' A spectrum with no points draws nothing.
 		If gSpectra(SPCNum).NumPoints > 0 Then
 			WorkingXScaleFactor = WorkingYScaleFactor / gSpectra(SPCNum).NumPoints
+		Else
+			Exit Sub
 		End If
 		
 		'GET AXIS RANGEs
@@ -344,9 +346,10 @@ Module PRNTCHRT
         End If
 
         'Find element of ScreenMaxX in WaveArray
-        If gWaveArray(SPCNum, gSpectra(SPCNum).NumPoints - 1) <> ScreenMaxX Then
+        ' A ScreenMaxX at or beyond the last wavelength ends the range at the last element.
+        If gWaveArray(SPCNum, gSpectra(SPCNum).NumPoints - 1) > ScreenMaxX Then
 
-            gUpperEle = CShort(((gWaveArray(SPCNum, gSpectra(SPCNum).NumPoints - 1) - ScreenMaxX) / (gWaveArray(SPCNum, gSpectra(SPCNum).NumPoints - 1) - gWaveArray(SPCNum, 0))) * gSpectra(SPCNum).NumPoints)
+            gUpperEle = CShort(((ScreenMaxX - gWaveArray(SPCNum, 0)) / (gWaveArray(SPCNum, gSpectra(SPCNum).NumPoints - 1) - gWaveArray(SPCNum, 0))) * (gSpectra(SPCNum).NumPoints - 1))
 
             If gWaveArray(SPCNum, gUpperEle) > ScreenMaxX Then
                 gUpperEle = gLowerEle

@@ -4,9 +4,13 @@ Friend Class PrinterOptionsForm
 	Inherits System.Windows.Forms.Form
 
     Private Sub BtnPrtOpOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnPrtOpOk.Click
-		' No range check here; Val reads the leading number, so "110%" gives 110 and non-numeric
-		' text gives 0.
-		gPrinterScale = CShort(Val(PrinterScaleBox.Text))
+		' Val reads the leading number, so "110%" gives 110 and non-numeric text gives 0. A scale
+		' beyond the Short range is refused and the scale stays as it was.
+		Try
+			gPrinterScale = CShort(Val(PrinterScaleBox.Text))
+		Catch ex As OverflowException
+			MsgBox("Printer scale is out of range.", MsgBoxStyle.Exclamation, "UniSpec")
+		End Try
     End Sub
 	
     Private Sub PrinterOptionsForm_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
@@ -43,7 +47,11 @@ End Sub
             ' Zeroing marks Enter as handled so it is not passed on to the text box.
             KeyAscii = 0
 
-            gPrinterScale = CShort(Val(PrinterScaleBox.Text))
+            Try
+                gPrinterScale = CShort(Val(PrinterScaleBox.Text))
+            Catch ex As OverflowException
+                MsgBox("Printer scale is out of range.", MsgBoxStyle.Exclamation, "UniSpec")
+            End Try
             PrinterOptionsForm.DefInstance.Close()
         End If
         If KeyAscii = 0 Then

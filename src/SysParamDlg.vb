@@ -78,8 +78,8 @@ Public Class SysParamDlg
     End Sub
 
     ''' <summary>
-    ''' CDbl follows the current culture, and an empty box fails too; the parsed value is discarded
-    ''' and the text stays as entered.
+    ''' CDbl follows the current culture, and an empty box fails too; the parsed value is discarded.
+    ''' Text that is not a number keeps the focus in its box until it is corrected.
     ''' </summary>
     Private Sub tbCoefA_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles tbCoefA.Validating
         Try
@@ -87,6 +87,7 @@ Public Class SysParamDlg
             coefA = CDbl(tbCoefA.Text)
         Catch ex As Exception
             MsgBox("Coefficient A must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
+            e.Cancel = True
         End Try
     End Sub
 
@@ -96,6 +97,7 @@ Public Class SysParamDlg
             coefB = CDbl(tbCoefB.Text)
         Catch ex As Exception
             MsgBox("Coefficient B must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
+            e.Cancel = True
         End Try
     End Sub
 
@@ -105,6 +107,7 @@ Public Class SysParamDlg
             coefC = CDbl(tbCoefC.Text)
         Catch ex As Exception
             MsgBox("Coefficient C must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
+            e.Cancel = True
         End Try
     End Sub
 

@@ -83,11 +83,12 @@ Friend Class TransDlgForm
 	End Sub
 
 	''' <summary>
-	''' The warning leaves e.Cancel unset, so focus still moves on and the text stays as typed.
+	''' Text that is not a number is warned of. The warning leaves e.Cancel unset, so focus still
+	''' moves on and the text stays as typed.
 	''' </summary>
 	Private Sub ABox_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ABox.Validating
 		Try
-			Val(ABox.Text)
+			Double.Parse(ABox.Text)
 		Catch excep As Exception
 			MsgBox("Factor A must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
 		End Try
@@ -95,7 +96,7 @@ Friend Class TransDlgForm
 
 	Private Sub BBox_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles BBox.Validating
 		Try
-			Val(BBox.Text)
+			Double.Parse(BBox.Text)
 		Catch excep As Exception
 			MsgBox("Factor B must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
 		End Try
@@ -103,7 +104,7 @@ Friend Class TransDlgForm
 
 	Private Sub CBox_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles CBox.Validating
 		Try
-			Val(CBox.Text)
+			Double.Parse(CBox.Text)
 		Catch excep As Exception
 			MsgBox("Factor C must be a number.", MsgBoxStyle.Exclamation, "UniSpec")
 		End Try

@@ -179,7 +179,7 @@ Module myGLOBAL 'Globals to use
     Public Const KEY_UP As Short = 38 'Keyboard Definition UP ARROW
     Public Const KEY_RIGHT As Short = 39 'Keyboard Definition RIGHT ARROW
     Public Const KEY_DOWN As Short = 40 'Keyboard Definition DOWN ARROW
-    Public Const gkKEY_DEL As Short = 39 'Keyboard Definition DELETE
+    Public Const gkKEY_DEL As Short = 46 'Keyboard Definition DELETE
     Public Const KEY_F1 As Short = 112 'Keyboard Definition F1 FUNCTION KEY
     Public Const KEY_F2 As Short = 113 'Keyboard Definition F2 FUNCTION KEY
     Public Const KEY_F3 As Short = 114 'Keyboard Definition F3 FUNCTION KEY

@@ -115,6 +115,45 @@ Public Class IndexTests
     End Sub
 
     <Fact>
+    Public Sub ZeroBandsEmptyTheListAndAreSavedAsZero()
+        Dim Items As Integer = -1
+        P.Answer(Of BandDefsForm)(Sub(d)
+                                      d.tbNumBands.Text = "2"
+                                      d.tbNumBands.Text = "0"
+                                      Items = d.cbxBands.Items.Count
+                                      d.DialogResult = DialogResult.OK
+                                  End Sub)
+        P.UI(Sub() Main.miBandDefs.PerformClick())
+        Assert.Equal(0, Items)
+        Assert.Equal(0S, gIndexVal.NumBands)
+        Assert.Contains("Number Of Bands=0", File.ReadAllText(Path.Combine(P.Dir, "UnispecIni.ini")))
+    End Sub
+
+    <Fact>
+    Public Sub AKineticsViewWithManualScalingTakesItsOwnLimits()
+        DefineBandsAndIndices()
+        If Not Main.miCalcRatio.Checked Then P.UI(Sub() Main.miCalcRatio.PerformClick())
+        P.UI(Sub() Main.miNextScan.PerformClick())
+        P.UI(Sub() Main.miNextScan.PerformClick())
+        P.Answer(Of MeasurePrefsDlg)(Sub(d)
+                                         d.cbxView.SelectedIndex = 1
+                                         d.cbxYScaleType.SelectedIndex = 1
+                                         d.tbMinY.Text = "0.5"
+                                         d.tbMaxY.Text = "2"
+                                         d.DialogResult = DialogResult.OK
+                                     End Sub)
+        P.UI(Sub() Main.miMeasurePrefs.PerformClick())
+        Try
+            P.UI(Sub() Main.miViewRatio.PerformClick())
+            Assert.Equal(0.5F, gSpectra(10).GridMinY)
+            Assert.Equal(2.0F, gSpectra(10).GridMaxY)
+        Finally
+            gAutoScaleOnArray(1) = -1
+            P.UI(Sub() Main.miViewRaw.PerformClick())
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CalculateRatioWithoutItsBandsSaysToSpecifyThem()
         Dim Numerator As Short = gIndexVal.RatioNumerator
         gIndexVal.RatioNumerator = 0

@@ -54,13 +54,21 @@ Public Class ProcessTests
 
     <Fact>
     Public Sub TransformTakesTheCoefficientsOfTheTransformDialog()
+        Dim Warned As Boolean = False
+        P.Answer(Function(f) f.GetType().Name.Contains("MessageBox"), Sub(f)
+                                                                          Warned = True
+                                                                          f.Close()
+                                                                      End Sub)
         P.Answer(Of TransDlgForm)(Sub(d)
+                                      d.ABox.Text = "two"
+                                      d.ValidateChildren()
                                       d.ABox.Text = "2"
                                       d.BBox.Text = "0"
                                       d.CBox.Text = "1"
                                       d.btnOK.PerformClick()
                                   End Sub)
         TwoFileMath(Function(d) d.rbFile1Raw, Function(d) d.rbFile2Raw, Function(d) d.btnMath2Trans)
+        Assert.True(Warned)
         Assert.Equal(2 * 115.0F + 1, gDataArray(0, 3))
     End Sub
 

@@ -55,6 +55,50 @@ Public Class SetupTests
     End Sub
 
     <Fact>
+    Public Sub SystemParametersKeepACoefficientThatIsNotANumberInItsBox()
+        Dim Refused As New Collections.Generic.List(Of Boolean)
+        For i As Integer = 1 To 3
+            P.Answer(Function(f) f.GetType().Name.Contains("MessageBox"), Sub(f) f.Close())
+        Next
+        P.Answer(Of SysParamDlg)(Sub(d)
+                                     For Each Box As TextBox In {d.tbCoefA, d.tbCoefB, d.tbCoefC}
+                                         Dim Kept As String = Box.Text
+                                         Box.Text = "x"
+                                         Refused.Add(Not d.ValidateChildren())
+                                         Box.Text = Kept
+                                     Next
+                                     d.DialogResult = DialogResult.Cancel
+                                 End Sub)
+        P.UI(Sub() Main.miInstrumentParams.PerformClick())
+        Assert.Equal({True, True, True}, Refused)
+    End Sub
+
+    <Fact>
+    Public Sub SystemParametersWithNoPortChosenKeepThePort()
+        P.Answer(Of SysParamDlg)(Sub(d)
+                                     d.cbxComPort.SelectedIndex = -1
+                                     d.DialogResult = DialogResult.OK
+                                 End Sub)
+        P.UI(Sub() Main.miInstrumentParams.PerformClick())
+        Assert.Equal(2S, gnPort)
+    End Sub
+
+    <Fact>
+    Public Sub ATextColorAboveTheShortRangeIsReadFromTheIni()
+        Dim IniFile As String = Path.Combine(P.Dir, "UnispecIni.ini")
+        ' The ini holds the settings in force, so only the color changes.
+        P.UI(Sub() FILEUTIL.WriteIni())
+        Assert.Contains("Text Color=0", Ini())
+        File.WriteAllText(IniFile, Ini().Replace("Text Color=0", "Text Color=16777215"))
+        Try
+            ReadIniAsAtTheNextStart()
+            Assert.Equal(16777215, gColorOf.Text)
+        Finally
+            gColorOf.Text = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AutoPreferencesSetTheDelayDirectoryAndAutoSaveName()
         Dim DataPath As String = gstrDefaultDataPath
         P.Answer(Of AutoPrefsDlg)(Sub(d)
