@@ -28,6 +28,8 @@ Public Class SysParamDlg
         ' With this set, a click on Cancel closes the modal dialog with Cancel, as btnOK does with
         ' OK.
         btnSysParamCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        ' Cancel closes the dialog even while a coefficient is not a number.
+        btnSysParamCancel.CausesValidation = False
         tbCoefA.Focus()
 
     End Sub
