@@ -47,11 +47,7 @@ End Sub
             ' Zeroing marks Enter as handled so it is not passed on to the text box.
             KeyAscii = 0
 
-            Try
-                gPrinterScale = CShort(Val(PrinterScaleBox.Text))
-            Catch ex As OverflowException
-                MsgBox("Printer scale is out of range.", MsgBoxStyle.Exclamation, "UniSpec")
-            End Try
+            BtnPrtOpOk_Click(eventSender, eventArgs)
             PrinterOptionsForm.DefInstance.Close()
         End If
         If KeyAscii = 0 Then
