@@ -58,9 +58,9 @@ Public Class AutoPrefsDlg
 
     Private Sub Button_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
         Select Case Asc(e.KeyChar)
-            Case 27 ' escape
+            Case KEY_ESCAPE
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 13 ' Return
+            Case KEY_ENTER
                 If btnExpandDefDir.Focused Then
                     btnExpandDefDir_Click(sender, e)
                 End If

@@ -117,24 +117,24 @@ SetArraySizes:
     
 	Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
 		Select Case Asc(e.KeyChar)
-			Case 27
+			Case KEY_ESCAPE
 				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-			Case 13
+			Case KEY_ENTER
 				Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		End Select
 	End Sub
 	Private Sub NonButton_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbNumBands.KeyPress, tbBandStart.KeyPress, tbBandEnd.KeyPress, cbxBands.KeyPress
 		Select Case Asc(e.KeyChar)
 			' Enter is not handled here, so it does not accept the dialog from these controls.
-			Case 27
+			Case KEY_ESCAPE
 				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 		End Select
 	End Sub
 	Private Sub Button_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
 		Select Case Asc(e.KeyChar)
-			Case 27
+			Case KEY_ESCAPE
 				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-			Case 13
+			Case KEY_ENTER
 				Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		End Select
 	End Sub

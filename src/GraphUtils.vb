@@ -651,7 +651,7 @@ Friend Module GraphUtils
         gGrfx = pbSpectraChart.CreateGraphics()
 
         ' left or right arrow not used, pick up the next character
-        If (Inkey < 33 Or Inkey > 40) And Inkey <> -1 And X <> -1.0# Then PR1.Dispose() : brush2.Dispose() : Exit Sub
+        If (Inkey < KEY_PAGEUP Or Inkey > KEY_DOWN) And Inkey <> -1 And X <> -1.0# Then PR1.Dispose() : brush2.Dispose() : Exit Sub
 
         If gSpectra(SPCNum).NumPoints < 2 Then PR1.Dispose() : brush2.Dispose() : Exit Sub
 
@@ -744,17 +744,17 @@ Friend Module GraphUtils
         ' left or right arrow
         Select Case Inkey
 
-            Case 37 'Left Arrow
+            Case KEY_LEFT
                 gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint - 1)
-            Case 39 'Right Arrow
+            Case KEY_RIGHT
                 gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint + 1)
-            Case 33 'Page UP Arrow
+            Case KEY_PAGEUP
                 gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint - 20)
-            Case 34 'Page DOWN Arrow
+            Case KEY_PAGEDOWN
                 gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint + 20)
-            Case 36 'Home
+            Case KEY_HOME
                 gSpectra(SPCNum).DatPoint = dFirstNumber
-            Case 35 'End
+            Case KEY_END
                 gSpectra(SPCNum).DatPoint = CShort(dFirstNumber + (CalcWidth / 2))
 
             Case -1

@@ -467,7 +467,7 @@ Public Class MDIForm1
         If gUniInited = False Then
           ' If the instrument has not been initialised yet, it is connected first. Nothing is sent
           ' when gBadConnection is set.
-          Call MMSPCAcqire(17)
+          Call MMSPCAcqire(gkTempSPCNum)
         End If
 
         If gBadConnection = False Then
@@ -481,14 +481,14 @@ Public Class MDIForm1
             'write the byte to the serial port
             'for now do a one stop bit and no parity check
             DebugLogWriteLineTS("btnShutter_Click: sending close", ETrace.eVerbose)
-            ByteArray(0) = 16          'close shutter command
+            ByteArray(0) = EUniSpecCommands.eCloseShutter
             SerialPort.Write(ByteArray, 0, 1)
           Else
             miShutter.Text = "Close shutter"
             btnShutter.Text = "Shutter Open"
 
             DebugLogWriteLineTS("btnShutter_Click: sending open", ETrace.eVerbose)
-            ByteArray(0) = 32          'open shutter command
+            ByteArray(0) = EUniSpecCommands.eOpenShutter
             SerialPort.Write(ByteArray, 0, 1)
           End If
         End If
@@ -985,7 +985,7 @@ Public Class MDIForm1
 
         'make sure instrument is connected
         If gUniInited = False Then
-          Call MMSPCAcqire(17)
+          Call MMSPCAcqire(gkTempSPCNum)
         End If
 
         If gBadConnection = False Then
@@ -1000,14 +1000,14 @@ Public Class MDIForm1
             'write the byte to the serial port
             'for now do a one stop bit and no parity check
             DebugLogWriteLineTS("miShutter_Click: sending close", ETrace.eVerbose)
-            ByteArray(0) = 16          'close shutter command
+            ByteArray(0) = EUniSpecCommands.eCloseShutter
             SerialPort.Write(ByteArray, 0, 1)
           Else
             miShutter.Text = "Close shutter"
             btnShutter.Text = "Shutter Open"
 
             DebugLogWriteLineTS("miShutter_Click: sending open", ETrace.eVerbose)
-            ByteArray(0) = 32          'open shutter command
+            ByteArray(0) = EUniSpecCommands.eOpenShutter
             SerialPort.Write(ByteArray, 0, 1)
           End If
         End If

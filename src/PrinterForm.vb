@@ -49,12 +49,12 @@ Partial Friend Class PrinterForm
     Private Sub PrinterForm_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         Dim KeyAscii As Short = CShort(Asc(eventArgs.KeyChar))
 
-        ' 27 is Escape, and it closes the shared default instance.
-        If KeyAscii = 27 Then
+        ' Escape closes the shared default instance.
+        If KeyAscii = KEY_ESCAPE Then
             DefInstance.Close()
         End If
 
-        If KeyAscii = 13 Then
+        If KeyAscii = KEY_ENTER Then
             PrintForms()
         End If
 

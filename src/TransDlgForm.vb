@@ -44,8 +44,8 @@ Friend Class TransDlgForm
 
 	Private Sub Controls_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ABox.KeyPress, CBox.KeyPress, BBox.KeyPress
 		Dim KeyAscii As Integer = Asc(e.KeyChar)
-		' 13 is Enter; it moves A to B and B to C, and leaves focus in C.
-		If KeyAscii = 13 Then
+		' Enter moves A to B and B to C, and leaves focus in C.
+		If KeyAscii = KEY_ENTER Then
 			If ABox.Focused Then
 				BBox.Focus()
 			ElseIf BBox.Focused Then
