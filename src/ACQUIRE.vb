@@ -125,7 +125,7 @@ Module ACQUIRE
             gWaveArray(aSPCNum, gNexBin) = gInstrumentWavelengths(gNexBin)
         Next
         With gSpectra(aSPCNum)
-            .NumPoints = 256
+            .NumPoints = gkMAXELEMENTS
             .MinX = gInstrumentWavelengths(0)
             .MaxX = gInstrumentWavelengths(255)
             .IntegrationTime = gPackedByteArray(1028) * 256 + gPackedByteArray(1029)
@@ -159,7 +159,7 @@ Module ACQUIRE
         Next
         If aSPCNum < gkDarkSPCNum Then
             gnSPCNum = aSPCNum
-            gFormSPCArray(0) = aSPCNum
+            gFormSPCArray(gkOnmdiform1) = aSPCNum
             CalculateIndexValues()
             If gAutoSaveOn <> 0 Then AutoSaveSpectrum()
         End If

@@ -41,7 +41,7 @@ Module CHART
             Dim wavdiff, MiX, MXX As Single
             Dim ttest As Boolean
             ' Zoom applies only to overlays 0 to 7; special spectra always use their full range.
-            If gZoomOn And aSPCNum < 8 Then
+            If gZoomOn And aSPCNum < gkDarkSPCNum Then
                 MXX = gHighWavelength
                 MiX = gLowWavelength
             Else '--display whole range
@@ -116,7 +116,7 @@ Module CHART
 
             ' The ratio conversion is used only for overlays 0 to 7 and only when the spectrum is
             ' not flagged ReflectanceOff; everything else is scaled on raw values.
-            If gViewReflectanceOn And aSPCNum <= 7 And Not (gSpectra(aSPCNum).ReflectanceOff) Then
+            If gViewReflectanceOn And aSPCNum <= gkMaxNumOverlays And Not (gSpectra(aSPCNum).ReflectanceOff) Then
                 If (Not gViewAbsorbanceOn) Then
                     'Reflectance is simply y-value.
                     If gRefArray(aSPCNum, gLowerEle) Then '--avoid division by zero at start of array
@@ -287,7 +287,7 @@ Module CHART
             zerolevel = gSpectra(aSPCNum).LowerGridPos + gSpectra(aSPCNum).GridMinY * gSpectra(aSPCNum).YScaleFactor
             ' The conversion must match the one in Autoscale so that the plotted values are the
             ' same ones the scale was computed from.
-            If CBool(gViewReflectanceOn = True And aSPCNum <= 7) And Not (gSpectra(aSPCNum).ReflectanceOff) Then
+            If CBool(gViewReflectanceOn = True And aSPCNum <= gkMaxNumOverlays) And Not (gSpectra(aSPCNum).ReflectanceOff) Then
                 'conversion from ratio or log ratio
                 For cNumele = 0 To gSpectra(aSPCNum).NumPoints - 1
 
@@ -390,7 +390,7 @@ Module CHART
 
             End If
 
-            If gZoomOn And aSPCNum < 8 Then
+            If gZoomOn And aSPCNum < gkDarkSPCNum Then
                 endwave = gHighWavelength
                 startwave = gLowWavelength
             Else 'show entire spectra range
@@ -527,24 +527,24 @@ Module CHART
 
             End If
             ' Spectrum 12 also updates the layout of spectrum 11.
-            If aSPCNum = 12 Then 'experimental plot
-                gSpectra(11).LeftGridPos = tLeftGridPos
-                gSpectra(11).RightGridPos = tRightGridPos
-                gSpectra(11).UpperGridPos = BottomGridPos
-                gSpectra(11).LowerGridPos = TopGridPos
+            If aSPCNum = gkExperimentalSPCNum Then 'experimental plot
+                gSpectra(gkNormDiffSPCNum).LeftGridPos = tLeftGridPos
+                gSpectra(gkNormDiffSPCNum).RightGridPos = tRightGridPos
+                gSpectra(gkNormDiffSPCNum).UpperGridPos = BottomGridPos
+                gSpectra(gkNormDiffSPCNum).LowerGridPos = TopGridPos
                 '-----
-                gSpectra(12).LeftGridPos = tLeftGridPos
-                gSpectra(12).RightGridPos = tRightGridPos
-                gSpectra(12).UpperGridPos = BottomGridPos
-                gSpectra(12).LowerGridPos = TopGridPos
-            ElseIf aSPCNum > 7 Then 'remember RSltn and DevMean are not indexes.
+                gSpectra(gkExperimentalSPCNum).LeftGridPos = tLeftGridPos
+                gSpectra(gkExperimentalSPCNum).RightGridPos = tRightGridPos
+                gSpectra(gkExperimentalSPCNum).UpperGridPos = BottomGridPos
+                gSpectra(gkExperimentalSPCNum).LowerGridPos = TopGridPos
+            ElseIf aSPCNum > gkMaxNumOverlays Then 'remember RSltn and DevMean are not indexes.
                 gSpectra(aSPCNum).LeftGridPos = tLeftGridPos
                 gSpectra(aSPCNum).RightGridPos = tRightGridPos
                 gSpectra(aSPCNum).UpperGridPos = BottomGridPos
                 gSpectra(aSPCNum).LowerGridPos = TopGridPos
             Else 'update all with the same layout info
                 ' Overlays 0 to 7 and spectra 8 and 9 share one layout.
-                For ix As Short = 0 To 9
+                For ix As Short = 0 To gkRefSPCNum
                     gSpectra(ix).LeftGridPos = tLeftGridPos
                     gSpectra(ix).RightGridPos = tRightGridPos
                     gSpectra(ix).UpperGridPos = BottomGridPos
@@ -563,32 +563,32 @@ Module CHART
             Dim y As Integer = ChartYPos
 
             Select Case aSPCNum
-                Case 8
+                Case gkDarkSPCNum
                     gGrfx.DrawString("DarkCurrent", gVarFont, DrBrush, x, y)
-                Case 9
+                Case gkRefSPCNum
                     If gDarkCorrectionOn Then
                         aGC.DrawString("Reference (DC on)", gVarFont, DrBrush, x, y)
                     Else
                         aGC.DrawString("Reference (DC off)", gVarFont, DrBrush, x, y)
                     End If
-                Case 10
+                Case gkRatioSPCNum
                     aGC.DrawString("Ratio Index", gVarFont, DrBrush, x, y)
-                Case 11
+                Case gkNormDiffSPCNum
                     aGC.DrawString("Normalized Difference Index", gVarFont, DrBrush, x, y)
-                Case 12
+                Case gkExperimentalSPCNum
                     aGC.DrawString("Experimental Index", gVarFont, DrBrush, x, y)
-                Case 13
+                Case gkDerivativeSPCNum
                     aGC.DrawString("Derivative Index", gVarFont, DrBrush, x, y)
-                Case 14
+                Case gkIntegralSPCNum
                     aGC.DrawString("Integral Index", gVarFont, DrBrush, x, y)
-                Case 15
+                Case gkAverageSPCNum
                     aGC.DrawString("Average Index", gVarFont, DrBrush, x, y)
-                Case 16
+                Case gkDiagnosticsSPCNum
                     aGC.DrawString("Diagnostics Index", gVarFont, DrBrush, x, y)
             End Select
 
 
-            If aSPCNum < 8 Then
+            If aSPCNum < gkDarkSPCNum Then
 
                 If Not gProcessing Then
 
@@ -754,7 +754,7 @@ Module CHART
 
         Try
 
-            If gZoomOn And aSPCNum < 8 Then
+            If gZoomOn And aSPCNum < gkDarkSPCNum Then
                 endwave = gHighWavelength
                 startwave = gLowWavelength
             Else 'show entire spectra range
@@ -894,7 +894,7 @@ Module CHART
                 If xpos > gSpectra(aSPCNum).RightGridPos Then Exit While
                 ' And binds before Or, so ticks are always drawn for spectra below 10 and
                 ' otherwise only when miViewTS is checked and gStampTime is -1.
-                If (MDIForm1.DefInstance.miViewTS.Checked And gStampTime = -1 Or aSPCNum < 10) Then
+                If (MDIForm1.DefInstance.miViewTS.Checked And gStampTime = -1 Or aSPCNum < gkRatioSPCNum) Then
                     aGC.DrawLine(DrPen, xpos, gSpectra(aSPCNum).UpperGridPos, xpos, gSpectra(aSPCNum).LowerGridPos) 'principle
 
                     'Puts Text under tick mark
@@ -1007,7 +1007,7 @@ Module CHART
             FourtyPctPos = gSpectra(aSPCNum).UpperGridPos + (gGridHeight * (1 - 0.4F))
             TwentyPctPos = gSpectra(aSPCNum).UpperGridPos + (gGridHeight * (1 - 0.2F))
 
-            If aSPCNum < 8 Then
+            If aSPCNum < gkDarkSPCNum Then
                 ' ChartXPos and ChartYPos are reused here as the text cursor for WriteNumber, so
                 ' DrawScale, which places the axis title from them, has to run before this method;
                 ' DrawGrid recomputes them on its next call.
@@ -1154,10 +1154,10 @@ Module CHART
     Public Sub ShowSpectra(ByRef aGC As Graphics, ByRef aSPCNum As Short, ByRef XAxisLabel As String)
 
 
-        If aSPCNum < 8 Then 'remember RSltn and DevMean are not indexes.
+        If aSPCNum < gkDarkSPCNum Then 'remember RSltn and DevMean are not indexes.
             ' A kinetics view leaves its own slot (10 to 16) as the start; the main chart takes
             ' its own start back.
-            If gStartSPCNum > 7 Then gStartSPCNum = gMdiform1StartSPCNum
+            If gStartSPCNum > gkMaxNumOverlays Then gStartSPCNum = gMdiform1StartSPCNum
             gMdiform1StartSPCNum = gStartSPCNum
         End If
         ' -1 means no marker spectrum is chosen, so this spectrum is used; it is reset at the end
@@ -1170,7 +1170,7 @@ Module CHART
 
         ' Special spectra other than 12 are drawn alone; overlays and spectrum 12 are drawn from
         ' gStartSPCNum.
-        If aSPCNum > 7 And aSPCNum <> 12 Then ' RSltn or DevMean
+        If aSPCNum > gkMaxNumOverlays And aSPCNum <> gkExperimentalSPCNum Then ' RSltn or DevMean
             tStartSPCNum = aSPCNum
         Else
             tStartSPCNum = gStartSPCNum
@@ -1191,7 +1191,7 @@ Module CHART
             ' each with its own scale.
             FILEUTIL.DebugLogWriteLine("ShowSpectra: unexpected execution local=" & tStartSPCNum & " aSPC=" & aSPCNum, myGLOBAL.ETrace.eVerbose)
             'draw all spectra with independent scaling
-            For ix = tStartSPCNum To 7
+            For ix = tStartSPCNum To gkMaxNumOverlays
                 Autoscale(ix) '--- set scale, collect array values.
                 CalcDraw(ix) '--- calc coordinates from scaling, array values
                 DrawDataOnChart(aGC, ix)

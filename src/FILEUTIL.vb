@@ -200,8 +200,8 @@ ReadData:
                 End If
                 ' Row 9 of gDataArray receives the third column of every file read, whatever
                 ' SPCNum is. It is then copied as the reference for SPCNum.
-                gDataArray(9, I) = CSng(temp)
-                gRefArray(SPCNum, I) = gDataArray(9, I)
+                gDataArray(gkRefSPCNum, I) = CSng(temp)
+                gRefArray(SPCNum, I) = gDataArray(gkRefSPCNum, I)
                 ' A zero wavelength ends the data. Its row is written into index I, but it is not
                 ' counted in NumPoints.
                 If gWaveArray(SPCNum, I) = 0 Then Exit Do
@@ -482,11 +482,11 @@ ReadIni:
                                 ReDim gBandStartArray(gIndexVal.NumBands)
                                 ReDim gBandEndArray(gIndexVal.NumBands)
                             Case "Ratio Use Average"
-                                gUseAverage(0) = CShort(Val(aStr2))
+                                gUseAverage(gkRatioIndex) = CShort(Val(aStr2))
                             Case "NormDiff Use Average"
-                                gUseAverage(1) = CShort(Val(aStr2))
+                                gUseAverage(gkNormDiffIndex) = CShort(Val(aStr2))
                             Case "Experimental Use Average"
-                                gUseAverage(2) = CShort(Val(aStr2))
+                                gUseAverage(gkExperimentalIndex) = CShort(Val(aStr2))
                             Case "Ratio Numerator"
                                 gIndexVal.RatioNumerator = CShort(Val(aStr2)) 'NDI
                             Case "Ratio Denomintor"
@@ -694,8 +694,8 @@ EndOfStartupSetup:
         If gNumToAverage = 0 Then gNumToAverage = 1
         If gAutoScanDelay < 4 Then gAutoScanDelay = 4
         If gColorOf.Text = 0 Then gColorOf.Text = 0
-        If gColorOf.CHART_Lines = 0 Then gColorOf.CHART_Lines = 8355711
-        If gColorOf.Curve = 0 Then gColorOf.Curve = 16711680 ' &HFF0000
+        If gColorOf.CHART_Lines = 0 Then gColorOf.CHART_Lines = gkGREY
+        If gColorOf.Curve = 0 Then gColorOf.Curve = gkBLUE
 
         K = CInt(gColorOf.Text)
 
@@ -876,7 +876,7 @@ EndOfStartupSetup:
         Dim aMsg As String
 
         ' Slots above 9 are index data and are not written as spectra.
-        If aSPCNum > 9 Then
+        If aSPCNum > gkRefSPCNum Then
             MsgBox("Please use 'Indices - Save' menu to save index data.", MsgBoxStyle.Information, "UniSpec")
             Exit Sub
         End If
@@ -951,7 +951,7 @@ EndOfStartupSetup:
             WriteHeader(aSPCNum, SW, strComment)
 
             ' Slots 0..7 save their reference column. Slots 8 and 9 write "0. " in its place.
-            If aSPCNum < 8 Then
+            If aSPCNum < gkDarkSPCNum Then
                 For K = 0 To gSpectra(aSPCNum).NumPoints - 1
                     SW.Write(gWaveArray(aSPCNum, K).ToString("####.0 ", Globalization.CultureInfo.InvariantCulture))
                     SW.Write(Chr(9)) 'TAB character
@@ -1198,9 +1198,9 @@ EndOfStartupSetup:
                 SW.WriteLine("Band End " & CleanInt(CShort(I + 1)) & "=" & CleanSingle(gBandEndArray(I))) 'bandend
             Next I
 
-            SW.WriteLine("Ratio Use Average=" & CleanInt(gUseAverage(0)))
-            SW.WriteLine("NormDiff Use Average=" & CleanInt(gUseAverage(1)))
-            SW.WriteLine("Experimental Use Average=" & CleanInt(gUseAverage(2)))
+            SW.WriteLine("Ratio Use Average=" & CleanInt(gUseAverage(gkRatioIndex)))
+            SW.WriteLine("NormDiff Use Average=" & CleanInt(gUseAverage(gkNormDiffIndex)))
+            SW.WriteLine("Experimental Use Average=" & CleanInt(gUseAverage(gkExperimentalIndex)))
             SW.WriteLine("Ratio Numerator=" & CleanInt(gIndexVal.RatioNumerator)) 'ndi
             SW.WriteLine("Ratio Denomintor=" & CleanInt(gIndexVal.RatioDenominator)) 'ndi
             SW.WriteLine("Norm. Diff. X=" & CleanInt(gIndexVal.NormDiffX)) 'ndi

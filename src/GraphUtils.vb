@@ -35,13 +35,13 @@ Friend Module GraphUtils
                 ' loop thru data and create ref array, calculate from original datapoints
                 For i = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     If gRefArray(gnSPCNum, i) <> 0 Then
-                        gDataArray(17, i) = gDataArray(gnSPCNum, i) / gRefArray(gnSPCNum, i)
+                        gDataArray(gkTempSPCNum, i) = gDataArray(gnSPCNum, i) / gRefArray(gnSPCNum, i)
                     Else
-                        gDataArray(17, i) = 1
+                        gDataArray(gkTempSPCNum, i) = 1
                     End If
-                    gWaveArray(17, i) = gWaveArray(gnSPCNum, i)
+                    gWaveArray(gkTempSPCNum, i) = gWaveArray(gnSPCNum, i)
                 Next i
-                SPCNum = 17
+                SPCNum = gkTempSPCNum
             Else
                 SPCNum = gnSPCNum
             End If
@@ -69,7 +69,7 @@ Friend Module GraphUtils
 
                 ' gUseAverage holds one switch per index: 0 for ratio, 1 for normalized
                 ' difference, 2 for experimental. Nonzero picks the band averages over the sums.
-                If CBool(gUseAverage(0)) Then
+                If CBool(gUseAverage(gkRatioIndex)) Then
                     SumResult = BandAveNumerator
                     Experimental = BandAveDenominator
                 Else
@@ -82,8 +82,8 @@ Friend Module GraphUtils
                 If Experimental <> 0 Then gIndexVal.Ratio = SumResult / Experimental
                 ' Setting gStartSPCNum to the slot number makes ShowIndexChart's loop cover slot
                 ' 10 only.
-                gStartSPCNum = 10
-                ShowIndexChart(gIndexVal.Ratio, 10, gRatioElementNum, gElapsedTime)
+                gStartSPCNum = gkRatioSPCNum
+                ShowIndexChart(gIndexVal.Ratio, gkRatioSPCNum, gRatioElementNum, gElapsedTime)
                 gRatioElementNum = gRatioElementNum + 1
             End If
 
@@ -99,7 +99,7 @@ Friend Module GraphUtils
                 StartBand = CShort(gIndexVal.NormDiffY - 1)
                 BandSumNormDiffY = Integrate(StartBand, BandAveNormDiffY, SPCNum)
 
-                If CBool(gUseAverage(1)) Then
+                If CBool(gUseAverage(gkNormDiffIndex)) Then
                     BandSum1 = BandAveNormDiffX
                     BandSum2 = BandAveNormDiffY
                 Else
@@ -132,7 +132,7 @@ Friend Module GraphUtils
 
                 ' The four locals are reused here. The BandSum pair carries bands 1 and 2 and the
                 ' BandAve pair carries bands 3 and 4, whether sums or averages were chosen.
-                If CBool(gUseAverage(2)) Then
+                If CBool(gUseAverage(gkExperimentalIndex)) Then
                     BandSumNumerator = BandAve1
                     BandSumDenominator = BandAve2
                     BandAveNumerator = BandAve3
@@ -193,22 +193,22 @@ Friend Module GraphUtils
             ' depends only on the menu item. With X or Y unset, a point is still added carrying
             ' the previous NormDiff.
             If MDIForm1.DefInstance.miCalcNDI.Checked = True Then
-                gStartSPCNum = 11
-                ShowIndexChart(gIndexVal.NormDiff, 11, gNormDiffElementNum, gElapsedTime)
+                gStartSPCNum = gkNormDiffSPCNum
+                ShowIndexChart(gIndexVal.NormDiff, gkNormDiffSPCNum, gNormDiffElementNum, gElapsedTime)
                 gNormDiffElementNum = gNormDiffElementNum + 1
             End If
 
             If MDIForm1.DefInstance.miCalcExper.Checked = True Then
-                gStartSPCNum = 12
-                ShowIndexChart(gIndexVal.Experimental, 12, gExperimentalElementnum, gElapsedTime)
+                gStartSPCNum = gkExperimentalSPCNum
+                ShowIndexChart(gIndexVal.Experimental, gkExperimentalSPCNum, gExperimentalElementnum, gElapsedTime)
                 gExperimentalElementnum = gExperimentalElementnum + 1
             End If
 
             If MDIForm1.DefInstance.miCalcDeriv.Checked = True And gIndexVal.Derivative <> 0 Then
                 FuncName = "Derivative Index"
                 gIndexVal.DerivResult = CalcDerivBand(SPCNum)
-                gStartSPCNum = 13
-                ShowIndexChart(gIndexVal.DerivResult, 13, gDerivativeElementNum, gElapsedTime)
+                gStartSPCNum = gkDerivativeSPCNum
+                ShowIndexChart(gIndexVal.DerivResult, gkDerivativeSPCNum, gDerivativeElementNum, gElapsedTime)
                 gDerivativeElementNum = gDerivativeElementNum + 1
             End If
 
@@ -218,8 +218,8 @@ Friend Module GraphUtils
                 ' EndBand only receives the band average here; the chart gets the sum.
                 gIndexVal.IntegralResult = Integrate(CShort(gIndexVal.Integral - 1), EndBand, SPCNum)
 
-                gStartSPCNum = 14
-                ShowIndexChart(gIndexVal.IntegralResult, 14, gIntegralElementNum, gElapsedTime)
+                gStartSPCNum = gkIntegralSPCNum
+                ShowIndexChart(gIndexVal.IntegralResult, gkIntegralSPCNum, gIntegralElementNum, gElapsedTime)
                 gIntegralElementNum = gIntegralElementNum + 1
             End If
 
@@ -228,8 +228,8 @@ Friend Module GraphUtils
                 ' Here the average is charted, and the sum returned in TempData is not used.
                 TempData = Integrate(CShort(gIndexVal.Average - 1), gIndexVal.AverageResult, SPCNum)
 
-                gStartSPCNum = 15
-                ShowIndexChart(gIndexVal.AverageResult, 15, gAverageElementNum, gElapsedTime)
+                gStartSPCNum = gkAverageSPCNum
+                ShowIndexChart(gIndexVal.AverageResult, gkAverageSPCNum, gAverageElementNum, gElapsedTime)
                 gAverageElementNum = gAverageElementNum + 1
             End If
 
@@ -237,9 +237,9 @@ Friend Module GraphUtils
                 FuncName = "Diagnostic Index"
                 TempData = Integrate(CShort(gIndexVal.Diagnostics - 1), EndBand, SPCNum)
 
-                gStartSPCNum = 16
+                gStartSPCNum = gkDiagnosticsSPCNum
                 ' This chart plots gVoltage, not the integration result.
-                ShowIndexChart(gVoltage, 16, gDiagnosticsElementNum, gElapsedTime)
+                ShowIndexChart(gVoltage, gkDiagnosticsSPCNum, gDiagnosticsElementNum, gElapsedTime)
                 gDiagnosticsElementNum = gDiagnosticsElementNum + 1
             End If
 
@@ -266,7 +266,7 @@ Friend Module GraphUtils
         Dim TempData As Single
         ' Reflectance applies only to slots 0 to 7 and uses gRefArray. A zero reference plots as
         ' 1.
-        If (gViewReflectanceOn = True And SPCNum <= 7) And Not gSpectra(SPCNum).ReflectanceOff Then
+        If (gViewReflectanceOn = True And SPCNum <= gkMaxNumOverlays) And Not gSpectra(SPCNum).ReflectanceOff Then
             If gRefArray(SPCNum, j) <> 0 Then
                 TempData = gDataArray(SPCNum, j) / gRefArray(SPCNum, j)
             Else
@@ -310,7 +310,7 @@ Friend Module GraphUtils
         Dim i As Short
         gMarkerActive = 0
 
-        For i = 0 To 16
+        For i = 0 To gkDiagnosticsSPCNum
             If gSpectra(i).MarkerActive <> 0 Then
                 gSpectra(i).DatPoint = 0
                 gSpectra(i).OldDatPoint = 0
@@ -346,7 +346,7 @@ Friend Module GraphUtils
 
             ' Zoom limits apply only to slots below 8. Other charts use their own MinX and MaxX,
             ' which for index charts are elapsed times.
-            If CBool(gZoomOn And (aSPC < 8)) Then
+            If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
                 rightx = gHighWavelength
                 leftx = gLowWavelength
             Else
@@ -416,7 +416,7 @@ Friend Module GraphUtils
             ScreenString = String.Format("{0:F1} ", gWaveArray(aSPC, gSpectra(aSPC).DatPoint))
             aG.DrawString(ScreenString, gVarFont, brush2, DisplayText, VoltagePixPos)
             DisplayText = CShort(DisplayText + aG.MeasureString(ScreenString, gVarFont).Width)
-            If aSPC < 10 Then
+            If aSPC < gkRatioSPCNum Then
                 ScreenString = "nm, "
             Else
                 ScreenString = "Seconds, "
@@ -424,10 +424,10 @@ Friend Module GraphUtils
             aG.DrawString(ScreenString, gVarFont, brush2, DisplayText, VoltagePixPos)
             DisplayText = CShort(DisplayText + aG.MeasureString(ScreenString, gVarFont).Width)
 
-            If (gViewReflectanceOn = True And aSPC <= 7) And Not gSpectra(aSPC).ReflectanceOff Then
+            If (gViewReflectanceOn = True And aSPC <= gkMaxNumOverlays) And Not gSpectra(aSPC).ReflectanceOff Then
                 ' if solid point compare sample to main spectra (8) to get refractance
-                If gDataArray(9, gSpectra(aSPC).DatPoint) <> 0 Then
-                    VoltageData = gDataArray(aSPC, gSpectra(aSPC).DatPoint) / gDataArray(9, gSpectra(aSPC).DatPoint)
+                If gDataArray(gkRefSPCNum, gSpectra(aSPC).DatPoint) <> 0 Then
+                    VoltageData = gDataArray(aSPC, gSpectra(aSPC).DatPoint) / gDataArray(gkRefSPCNum, gSpectra(aSPC).DatPoint)
                 Else
                     VoltageData = 1
                 End If
@@ -447,7 +447,7 @@ Friend Module GraphUtils
             ScreenString = CHART.FormatNumber(VoltageData, "")
             aG.DrawString(ScreenString, gVarFont, brush2, DisplayText, VoltagePixPos)
             DisplayText = CShort(DisplayText + aG.MeasureString(ScreenString, gVarFont).Width)
-            If aSPC < 10 Then
+            If aSPC < gkRatioSPCNum Then
                 ' The pixel number shown is 1-based.
                 ScreenString = ", Pixel=" & FILEUTIL.CleanInt(CShort(gSpectra(aSPC).DatPoint + 1))
                 aG.DrawString(ScreenString, gVarFont, brush2, DisplayText, VoltagePixPos)
@@ -485,7 +485,7 @@ Friend Module GraphUtils
         If gSpectra(aSPC).NumPoints < 2 Then Exit Sub
 
         ' if there is zoom and not a summary chart
-        If CBool(gZoomOn And (aSPC < 8)) Then
+        If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -579,7 +579,7 @@ Friend Module GraphUtils
         If gSpectra(aSPC).NumPoints < 2 Then Exit Sub
 
         ' if there is zoom and not a summary chart
-        If CBool(gZoomOn And (aSPC < 8)) Then
+        If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -663,7 +663,7 @@ Friend Module GraphUtils
         Dim VoltageData As Single
         Dim ScreenString As String
 
-        If CBool(gZoomOn And (SPCNum < 8)) Then
+        If CBool(gZoomOn And (SPCNum < gkDarkSPCNum)) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -794,7 +794,7 @@ Friend Module GraphUtils
             ' draw cross hair if solid point is on
             CrossHair(FormX, OldDatPos, NewVoltagePixPos)
 
-            If SPCNum < 8 Then
+            If SPCNum < gkDarkSPCNum Then
                 X = gGrfx.MeasureString("000.0 nm, 0.000, pixel=100", gVarFont).Width
             Else
                 X = gGrfx.MeasureString("000.0 Seconds, 0.000", gVarFont).Width
@@ -842,7 +842,7 @@ Friend Module GraphUtils
         ScreenString = CStr(gWaveArray(SPCNum, gSpectra(SPCNum).DatPoint))
         gGrfx.DrawString(ScreenString, gVarFont, brush2, ScreenPos, ScreenHeight)
         ScreenPos = CShort(ScreenPos + gGrfx.MeasureString(ScreenString, gVarFont).Width)
-        If SPCNum < 10 Then
+        If SPCNum < gkRatioSPCNum Then
             ScreenString = "nm, "
         Else
             ScreenString = "Seconds, "
@@ -850,10 +850,10 @@ Friend Module GraphUtils
         gGrfx.DrawString(ScreenString, gVarFont, brush2, ScreenPos, ScreenHeight)
         ScreenPos = CShort(ScreenPos + gGrfx.MeasureString(ScreenString, gVarFont).Width)
 
-        If (gViewReflectanceOn = True And SPCNum <= 7) And Not gSpectra(SPCNum).ReflectanceOff Then
+        If (gViewReflectanceOn = True And SPCNum <= gkMaxNumOverlays) And Not gSpectra(SPCNum).ReflectanceOff Then
             ' if solid point compare sample to main spectra (8) to get refractance
-            If gDataArray(9, gSpectra(SPCNum).DatPoint) <> 0 Then
-                VoltageData = gDataArray(SPCNum, gSpectra(SPCNum).DatPoint) / gDataArray(9, gSpectra(SPCNum).DatPoint)
+            If gDataArray(gkRefSPCNum, gSpectra(SPCNum).DatPoint) <> 0 Then
+                VoltageData = gDataArray(SPCNum, gSpectra(SPCNum).DatPoint) / gDataArray(gkRefSPCNum, gSpectra(SPCNum).DatPoint)
             Else
                 VoltageData = 1
             End If
@@ -872,7 +872,7 @@ Friend Module GraphUtils
         ScreenString = CHART.FormatNumber(VoltageData, "")
         gGrfx.DrawString(ScreenString, gVarFont, brush2, ScreenPos, ScreenHeight)
         ScreenPos = CShort(ScreenPos + gGrfx.MeasureString(ScreenString, gVarFont).Width)
-        If SPCNum < 10 Then
+        If SPCNum < gkRatioSPCNum Then
             ScreenString = ", Pixel=" & FILEUTIL.CleanInt(CShort(gSpectra(SPCNum).DatPoint + 1))
             gGrfx.DrawString(ScreenString, gVarFont, brush2, ScreenPos, ScreenHeight)
             ScreenPos = CShort(ScreenPos + gGrfx.MeasureString(ScreenString, gVarFont).Width)
@@ -910,7 +910,7 @@ Friend Module GraphUtils
     End Sub
 
     ''' <summary>
-    ''' gFormSPCArray(0) holds the slot shown on the main form. SwapActiveChart runs only when that
+    ''' gFormSPCArray(gkOnmdiform1) holds the slot shown on the main form. SwapActiveChart runs only when that
     ''' slot changes.
     ''' </summary>
     Public Sub SelectActiveChart(ByRef SPCNum As Short)
@@ -919,8 +919,8 @@ Friend Module GraphUtils
 
         NewSPC = SPCNum
 
-        OldSPCNum = gFormSPCArray(0)
-        gFormSPCArray(0) = NewSPC
+        OldSPCNum = gFormSPCArray(gkOnmdiform1)
+        gFormSPCArray(gkOnmdiform1) = NewSPC
 
         If NewSPC <> OldSPCNum Then SwapActiveChart(MDIForm1.DefInstance, NewSPC, OldSPCNum)
 
@@ -961,7 +961,7 @@ Friend Module GraphUtils
 
         Select Case gnOnFormX
 
-            Case 0
+            Case gkOnmdiform1
                 ' main chart open, so rotate using bounds main chart minumum, overlay chart maximum
                 If gStartSPCNum < gnSPCNum Then
                     MinSPCNum = CShort(gStartSPCNum)
@@ -979,18 +979,18 @@ Friend Module GraphUtils
                     gFormSPCArray(gnOnFormX) = CShort(NewSPCNum)
                 End If
 
-            Case 2
+            Case gkOnNormDiffForm
                 ' normalized difference chart open, so rotate using bounds minimum normalized, maximum experimental
                 If MDIForm1.DefInstance.miCalcNDI.Checked = True And MDIForm1.DefInstance.miCalcExper.Checked = True Then
-                    MinSPCNum = 11
-                    MaxSPCNum = 12
+                    MinSPCNum = gkNormDiffSPCNum
+                    MaxSPCNum = gkExperimentalSPCNum
                     RotateSPCNum(OldSPCNum, NewSPCNum, MinSPCNum, MaxSPCNum)
                 End If
 
-            Case 5
+            Case gkOnAverageForm
                 ' average chart open, so rotate using averages (15,15)
-                MinSPCNum = 15
-                MaxSPCNum = 15
+                MinSPCNum = gkAverageSPCNum
+                MaxSPCNum = gkAverageSPCNum
                 RotateSPCNum(OldSPCNum, NewSPCNum, MinSPCNum, MaxSPCNum)
 
             Case Else
@@ -1044,7 +1044,7 @@ Friend Module GraphUtils
             Select Case i
 
                 ' Slot 12 always takes gIndexVal.Experimental, whatever Value was passed.
-                Case 12
+                Case gkExperimentalSPCNum
                     gDataArray(i, ArrayElementNum) = gIndexVal.Experimental
                 Case Else
 

@@ -84,9 +84,9 @@ Public Class KinTabDlg
         ' Slot 0 is the ratio index, 1 the normalized difference and 2 the user-defined index.
         ' Item 0 of each type box is "average", so 1 means average, and any other choice,
         ' including no selection, stores 0 for integral.
-        If (cbRatioType.SelectedIndex() = 0) Then gUseAverage(0) = 1 Else gUseAverage(0) = 0
-        If (cbNdType.SelectedIndex() = 0) Then gUseAverage(1) = 1 Else gUseAverage(1) = 0
-        If (cbExperType.SelectedIndex() = 0) Then gUseAverage(2) = 1 Else gUseAverage(2) = 0
+        If (cbRatioType.SelectedIndex() = 0) Then gUseAverage(gkRatioIndex) = 1 Else gUseAverage(gkRatioIndex) = 0
+        If (cbNdType.SelectedIndex() = 0) Then gUseAverage(gkNormDiffIndex) = 1 Else gUseAverage(gkNormDiffIndex) = 0
+        If (cbExperType.SelectedIndex() = 0) Then gUseAverage(gkExperimentalIndex) = 1 Else gUseAverage(gkExperimentalIndex) = 0
 
         ' Runs after every value is copied, so the file holds the complete new selection.
         WriteIni()  'store what the current user index selected
@@ -223,7 +223,7 @@ Public Class KinTabDlg
 
             ' Any nonzero flag selects "average" and zero selects "integral", mirroring the 1 or 0
             ' that OK_Click writes.
-            If (gUseAverage(0) <> 0) Then 'if true, then average mode is set
+            If (gUseAverage(gkRatioIndex) <> 0) Then 'if true, then average mode is set
                 cbRatioType.SelectedIndex = 0
             Else
                 cbRatioType.SelectedIndex = 1
@@ -240,7 +240,7 @@ Public Class KinTabDlg
                 cbNdY.SelectedIndex = gIndexVal.NormDiffY
             End If
 
-            If (gUseAverage(1) <> 0) Then 'if true, then average mode is set
+            If (gUseAverage(gkNormDiffIndex) <> 0) Then 'if true, then average mode is set
                 cbNdType.SelectedIndex = 0
             Else
                 cbNdType.SelectedIndex = 1
@@ -270,7 +270,7 @@ Public Class KinTabDlg
                 cbB4.SelectedIndex = gIndexVal.Band4
             End If
 
-            If (gUseAverage(2) <> 0) Then 'if true, then average mode is set
+            If (gUseAverage(gkExperimentalIndex) <> 0) Then 'if true, then average mode is set
                 cbExperType.SelectedIndex = 0
             Else
                 cbExperType.SelectedIndex = 1

@@ -509,7 +509,7 @@ Module MATHUTIL
                 'flatten a reflectance or absorbance curve
                 If gTransFormA = 0 And gTransFormB = 0 Then
                     'create data for individual scans
-                    gSpectra(gnSPCNum).NumPoints = 256
+                    gSpectra(gnSPCNum).NumPoints = gkMAXELEMENTS
                     gnValidSpectra = -1
                     gSpectra(gnSPCNum).MinX = gInstrumentWavelengths(0)
                     'fill in x axis
@@ -762,32 +762,32 @@ Module MATHUTIL
 
             'only calculate absorbance or reflectance for first operation
             Select Case gSpectra(1).SpectraType
-                ' Type 1 operands are divided by their reference. DoOperationRefl divides both
-                ' operands, FirstOp only the first and SecondOp only the second. For types other
-                ' than 1 and 2, the gRefArray row is passed in place of the data row.
-                Case 1 'rawdataOpData
+                ' Reflectance operands are divided by their reference. DoOperationRefl divides both
+                ' operands, FirstOp only the first and SecondOp only the second. For reference
+                ' operands, the gRefArray row is passed in place of the data row.
+                Case SPECTRADATATYPE.eReflectance
                     Select Case gSpectra(2).SpectraType
-                        Case 1
+                        Case SPECTRADATATYPE.eReflectance
                             DoOperationRefl(gDataArray, gDataArray)
-                        Case 2
+                        Case SPECTRADATATYPE.eRaw
                             DoOperationReflFirstOp(gDataArray, gDataArray)
                         Case Else
                             DoOperationReflFirstOp(gDataArray, gRefArray)
                     End Select
-                Case 2 'rawdataOperand
+                Case SPECTRADATATYPE.eRaw
                     Select Case gSpectra(2).SpectraType
-                        Case 1
+                        Case SPECTRADATATYPE.eReflectance
                             DoOperationReflSecondOp(gDataArray, gDataArray)
-                        Case 2
+                        Case SPECTRADATATYPE.eRaw
                             DoOperation(gDataArray, gDataArray)
                         Case Else
                             DoOperation(gDataArray, gRefArray)
                     End Select
                 Case Else
                     Select Case gSpectra(2).SpectraType
-                        Case 1
+                        Case SPECTRADATATYPE.eReflectance
                             DoOperationReflSecondOp(gRefArray, gDataArray)
-                        Case 2
+                        Case SPECTRADATATYPE.eRaw
                             DoOperation(gRefArray, gDataArray)
                         Case Else
                             DoOperation(gRefArray, gRefArray)
@@ -847,7 +847,7 @@ Module MATHUTIL
                 For WaveCtr = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     gDataArray(gnSPCNum, WaveCtr) = Array1(1, WaveCtr) + Array2(2, WaveCtr)
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
-                    If gSpectra(2).SpectraType = 3 Then
+                    If gSpectra(2).SpectraType = SPECTRADATATYPE.eReference Then
                         gRefArray(gnSPCNum, WaveCtr) = 1
                     Else
                         gRefArray(gnSPCNum, WaveCtr) = 1
@@ -858,7 +858,7 @@ Module MATHUTIL
                 For WaveCtr = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     gDataArray(gnSPCNum, WaveCtr) = Array1(1, WaveCtr) - Array2(2, WaveCtr)
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
-                    If gSpectra(2).SpectraType = 3 Then 'absorbance
+                    If gSpectra(2).SpectraType = SPECTRADATATYPE.eReference Then
                         gRefArray(gnSPCNum, WaveCtr) = 1
                     Else
                         gRefArray(gnSPCNum, WaveCtr) = 1
@@ -869,7 +869,7 @@ Module MATHUTIL
                 For WaveCtr = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     gDataArray(gnSPCNum, WaveCtr) = Array1(1, WaveCtr) * Array2(2, WaveCtr)
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
-                    If gSpectra(2).SpectraType = 3 Then
+                    If gSpectra(2).SpectraType = SPECTRADATATYPE.eReference Then
                         gRefArray(gnSPCNum, WaveCtr) = 1
                     Else
                         gRefArray(gnSPCNum, WaveCtr) = 1
@@ -886,7 +886,7 @@ Module MATHUTIL
                         gDataArray(gnSPCNum, WaveCtr) = 1
                     End If
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
-                    If gSpectra(2).SpectraType = 3 Then
+                    If gSpectra(2).SpectraType = SPECTRADATATYPE.eReference Then
                         gRefArray(gnSPCNum, WaveCtr) = 1
                     Else
                         gRefArray(gnSPCNum, WaveCtr) = 1
@@ -897,7 +897,7 @@ Module MATHUTIL
                 'flatten a reflectance or absorbance curve
                 If gTransFormA = 0 And gTransFormB = 0 Then
                     'create data for individual scans
-                    gSpectra(gnSPCNum).NumPoints = 256
+                    gSpectra(gnSPCNum).NumPoints = gkMAXELEMENTS
                     gnValidSpectra = -1
                     gSpectra(gnSPCNum).MinX = gInstrumentWavelengths(0)
                     'fill in x axis
@@ -912,7 +912,7 @@ Module MATHUTIL
                 For WaveCtr = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     gDataArray(gnSPCNum, WaveCtr) = gTransFormA * Array1(1, WaveCtr) + gTransFormB * Array2(2, WaveCtr) + gTransFormC
                     gWaveArray(gnSPCNum, WaveCtr) = gWaveArray(1, WaveCtr)
-                    If gSpectra(2).SpectraType = 3 Then
+                    If gSpectra(2).SpectraType = SPECTRADATATYPE.eReference Then
                         gRefArray(gnSPCNum, WaveCtr) = 1
                     Else
                         gRefArray(gnSPCNum, WaveCtr) = 1
@@ -967,7 +967,7 @@ Module MATHUTIL
                 'flatten a reflectance or absorbance curve
                 If gTransFormA = 0 And gTransFormB = 0 Then
                     'create data for individual scans
-                    gSpectra(gnSPCNum).NumPoints = 256
+                    gSpectra(gnSPCNum).NumPoints = gkMAXELEMENTS
                     gnValidSpectra = -1
                     gSpectra(gnSPCNum).MinX = gInstrumentWavelengths(0)
                     'fill in x axis
@@ -1027,7 +1027,7 @@ Module MATHUTIL
                 'flatten a reflectance or absorbance curve
                 If gTransFormA = 0 And gTransFormB = 0 Then
                     'create data for individual scans
-                    gSpectra(gnSPCNum).NumPoints = 256
+                    gSpectra(gnSPCNum).NumPoints = gkMAXELEMENTS
                     gnValidSpectra = -1
                     gSpectra(gnSPCNum).MinX = gInstrumentWavelengths(0)
                     'fill in x axis
@@ -1088,7 +1088,7 @@ Module MATHUTIL
                 'flatten a reflectance or absorbance curve
                 If gTransFormA = 0 And gTransFormB = 0 Then
                     'create data for individual scans
-                    gSpectra(gnSPCNum).NumPoints = 256
+                    gSpectra(gnSPCNum).NumPoints = gkMAXELEMENTS
                     gnValidSpectra = -1
                     gSpectra(gnSPCNum).MinX = gInstrumentWavelengths(0)
                     'fill in x axis

@@ -133,9 +133,9 @@ Public Class MDIForm1
 
     'init array values, rest are 0
     gPrinterScale = 100
-    gFormSPCArray(0) = 0
-    gFormSPCArray(2) = 11
-    gFormSPCArray(5) = 15
+    gFormSPCArray(gkOnmdiform1) = 0
+    gFormSPCArray(gkOnNormDiffForm) = gkNormDiffSPCNum
+    gFormSPCArray(gkOnAverageForm) = gkAverageSPCNum
     gReqIntTime = 2000
     gReqNumtoa = 1
     gReqIntens = 0
@@ -697,7 +697,7 @@ Public Class MDIForm1
   Private Sub miRawData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewRaw.Click
     ' Slots 8 and above are dark, reference and kinetics data, so raw, reflectance and absorbance
     ' views fall back to slot 0 for them.
-    If gnSPCNum >= 8 Then
+    If gnSPCNum >= gkDarkSPCNum Then
       gnMainViewSpectraNumber = 0
     Else
       gnMainViewSpectraNumber = gnSPCNum
@@ -705,7 +705,7 @@ Public Class MDIForm1
 
     gMarkerToView = gnMainViewSpectraNumber
     gstrMainViewXLabel = ""
-    gFormSPCArray(0) = gnSPCNum
+    gFormSPCArray(gkOnmdiform1) = gnSPCNum
 
     'now cal the reflectance and absorbance of the data, using ref corr,dark,and ref...
     'for now I do it everytime the button is pressed.
@@ -719,14 +719,14 @@ Public Class MDIForm1
 
   Private Sub miReflectance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewReflectance.Click
     'set the form array to the main chart.
-    If gnSPCNum >= 8 Then
+    If gnSPCNum >= gkDarkSPCNum Then
       gnMainViewSpectraNumber = 0
     Else
       gnMainViewSpectraNumber = gnSPCNum
     End If
     gMarkerToView = gnMainViewSpectraNumber
     gstrMainViewXLabel = ""
-    gFormSPCArray(0) = gnSPCNum
+    gFormSPCArray(gkOnmdiform1) = gnSPCNum
 
     'now cal the reflectance and absorbance of the data, using ref corr,dark,and ref...
     'for now I do it everytime the button is pressed.
@@ -740,14 +740,14 @@ Public Class MDIForm1
 
   Private Sub miAbsorbance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewAbsorbance.Click
     'set the form array to the main chart.
-    If gnSPCNum >= 8 Then
+    If gnSPCNum >= gkDarkSPCNum Then
       gnMainViewSpectraNumber = 0
     Else
       gnMainViewSpectraNumber = gnSPCNum
     End If
     gMarkerToView = gnMainViewSpectraNumber
     gstrMainViewXLabel = ""
-    gFormSPCArray(0) = gnSPCNum
+    gFormSPCArray(gkOnmdiform1) = gnSPCNum
     'now cal the reflectance and absorbance of the data, using ref corr,dark,and ref...
     'for now I do it everytime the button is pressed.
 
@@ -766,11 +766,11 @@ Public Class MDIForm1
   Private Sub miDarkView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewDark.Click
     'save the status of the autoscale flag for that view
     Dim nTemp As Short
-    nTemp = gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(8))
+    nTemp = gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkDarkSPCNum))
     'force autoscale off for display. restore when leave this view
-    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(8)) = -1
-    gnMainViewSpectraNumber = 8
-    gMarkerToView = 8
+    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkDarkSPCNum)) = -1
+    gnMainViewSpectraNumber = gkDarkSPCNum
+    gMarkerToView = gkDarkSPCNum
     gstrMainViewXLabel = ""
 
     'set the reflectance flag if not alrerady set
@@ -779,17 +779,17 @@ Public Class MDIForm1
     SetRawReflectanceAbsorbanceUI()
     CheckViewItem(miViewDark)
     pbSpectraChart.Refresh()
-    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(8)) = nTemp
+    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkDarkSPCNum)) = nTemp
   End Sub
   ''' <summary>
   ''' Same forced-autoscale pattern as the dark view, applied to the reference in slot 9.
   ''' </summary>
   Private Sub miReferenceView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewReference.Click
     Dim nTemp As Short
-    nTemp = gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(9))
-    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(9)) = -1
-    gnMainViewSpectraNumber = 9
-    gMarkerToView = 9
+    nTemp = gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkRefSPCNum))
+    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkRefSPCNum)) = -1
+    gnMainViewSpectraNumber = gkRefSPCNum
+    gMarkerToView = gkRefSPCNum
     gstrMainViewXLabel = ""
 
     'set the refelctance flag if not alrerady set
@@ -798,7 +798,7 @@ Public Class MDIForm1
     SetRawReflectanceAbsorbanceUI()
     CheckViewItem(miViewReference)
     pbSpectraChart.Refresh()
-    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(9)) = nTemp
+    gAutoScaleOnArray(MATHUTIL.FormFromSPCNum(gkRefSPCNum)) = nTemp
   End Sub
 
   Private Sub btnPrefs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrefs.Click
@@ -972,7 +972,7 @@ Public Class MDIForm1
     'first toggle flag and change label
     gViewReflectanceOn = Not gViewReflectanceOn
     SetRawReflectanceAbsorbanceUI()
-    gFormSPCArray(0) = gnSPCNum
+    gFormSPCArray(gkOnmdiform1) = gnSPCNum
     gMarkerToView = gnSPCNum
     pbSpectraChart.Refresh()
   End Sub
@@ -1098,8 +1098,8 @@ Public Class MDIForm1
             For nTemp = 0 To gSpectra(gnSPCNum).NumPoints - 1
               ' The conversion overwrites the source slot in place, dividing by the reference in
               ' slot 9. A zero reference gives 1. Example: data 100, reference 200 gives 0.5.
-              If gDataArray(9, nTemp) <> 0 Then
-                gDataArray(gnSPCNum, nTemp) = gDataArray(gnSPCNum, nTemp) / gDataArray(9, nTemp)
+              If gDataArray(gkRefSPCNum, nTemp) <> 0 Then
+                gDataArray(gnSPCNum, nTemp) = gDataArray(gnSPCNum, nTemp) / gDataArray(gkRefSPCNum, nTemp)
               Else
                 gDataArray(gnSPCNum, nTemp) = 1
               End If
@@ -1111,7 +1111,7 @@ Public Class MDIForm1
               ' gives ln 2 / 2.306, about 0.301. A zero data point or a non-positive ratio gives
               ' 0.
               If gDataArray(gnSPCNum, nTemp) <> 0 Then
-                gDataArray(gnSPCNum, nTemp) = gDataArray(9, nTemp) / gDataArray(gnSPCNum, nTemp)
+                gDataArray(gnSPCNum, nTemp) = gDataArray(gkRefSPCNum, nTemp) / gDataArray(gnSPCNum, nTemp)
                 If gDataArray(gnSPCNum, nTemp) > 0.0 Then
                   gDataArray(gnSPCNum, nTemp) = Math.Log(gDataArray(gnSPCNum, nTemp)) / 2.306
                 Else
@@ -1573,9 +1573,9 @@ Public Class MDIForm1
 #Region "View Averages "
   Private Sub miViewAverage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewAverage.Click
     CheckViewItem(miViewAverage)
-    gMarkerToView = 15        'average form
-    gStartSPCNum = 15
-    gnMainViewSpectraNumber = 15
+    gMarkerToView = gkAverageSPCNum        'average form
+    gStartSPCNum = gkAverageSPCNum
+    gnMainViewSpectraNumber = gkAverageSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1585,9 +1585,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewRatio_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewRatio.Click
     CheckViewItem(miViewRatio)
-    gMarkerToView = 10        'ratio form
-    gStartSPCNum = 10
-    gnMainViewSpectraNumber = 10
+    gMarkerToView = gkRatioSPCNum        'ratio form
+    gStartSPCNum = gkRatioSPCNum
+    gnMainViewSpectraNumber = gkRatioSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1596,9 +1596,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewNDI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewNDI.Click
     CheckViewItem(miViewNDI)
-    gMarkerToView = 11        'NDI form
-    gStartSPCNum = 11
-    gnMainViewSpectraNumber = 11
+    gMarkerToView = gkNormDiffSPCNum        'NDI form
+    gStartSPCNum = gkNormDiffSPCNum
+    gnMainViewSpectraNumber = gkNormDiffSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1606,9 +1606,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewExper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewExper.Click
     CheckViewItem(miViewExper)
-    gMarkerToView = 12        'experimental form
-    gStartSPCNum = 12
-    gnMainViewSpectraNumber = 12
+    gMarkerToView = gkExperimentalSPCNum        'experimental form
+    gStartSPCNum = gkExperimentalSPCNum
+    gnMainViewSpectraNumber = gkExperimentalSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1616,9 +1616,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewDeriv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewDeriv.Click
     CheckViewItem(miViewDeriv)
-    gMarkerToView = 13        'derivative form
-    gStartSPCNum = 13
-    gnMainViewSpectraNumber = 13
+    gMarkerToView = gkDerivativeSPCNum        'derivative form
+    gStartSPCNum = gkDerivativeSPCNum
+    gnMainViewSpectraNumber = gkDerivativeSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1626,9 +1626,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewIntegral_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewIntegral.Click
     CheckViewItem(miViewIntegral)
-    gMarkerToView = 14        'integral form
-    gStartSPCNum = 14
-    gnMainViewSpectraNumber = 14
+    gMarkerToView = gkIntegralSPCNum        'integral form
+    gStartSPCNum = gkIntegralSPCNum
+    gnMainViewSpectraNumber = gkIntegralSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()
@@ -1636,9 +1636,9 @@ Public Class MDIForm1
   End Sub
   Private Sub miViewDiag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewDiag.Click
     CheckViewItem(miViewDiag)
-    gMarkerToView = 16        'diagnostic form
-    gStartSPCNum = 16
-    gnMainViewSpectraNumber = 16
+    gMarkerToView = gkDiagnosticsSPCNum        'diagnostic form
+    gStartSPCNum = gkDiagnosticsSPCNum
+    gnMainViewSpectraNumber = gkDiagnosticsSPCNum
     gstrMainViewXLabel = "Time (s)"
     gShowSpectra = True
     pbSpectraChart.Refresh()

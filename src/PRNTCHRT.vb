@@ -42,7 +42,7 @@ Module PRNTCHRT
 		End If
 		
 		'GET AXIS RANGEs
-        If (gZoomOn And (SPCNum < 8)) Then
+        If (gZoomOn And (SPCNum < gkDarkSPCNum)) Then
             ' The zoom range applies only to data spectra 0-7; derived spectra always print their
             ' own MinX..MaxX.
             ScreenMaxX = gHighWavelength
@@ -139,19 +139,19 @@ Module PRNTCHRT
         Dim TitleOffsetY As Short
         N = 0
         ' Spectrum 12 is drawn on the same grid as spectrum 11, so both get the same positions.
-        If SPCNum = 12 Then
-            gSpectra(11).LeftGridPos = LeftGridPos
-            gSpectra(11).RightGridPos = rightgridpos
-            gSpectra(11).UpperGridPos = UpperGridPos
-            gSpectra(11).LowerGridPos = LowerGridPos
+        If SPCNum = gkExperimentalSPCNum Then
+            gSpectra(gkNormDiffSPCNum).LeftGridPos = LeftGridPos
+            gSpectra(gkNormDiffSPCNum).RightGridPos = rightgridpos
+            gSpectra(gkNormDiffSPCNum).UpperGridPos = UpperGridPos
+            gSpectra(gkNormDiffSPCNum).LowerGridPos = LowerGridPos
 
-            gSpectra(12).LeftGridPos = LeftGridPos
-            gSpectra(12).RightGridPos = rightgridpos
-            gSpectra(12).UpperGridPos = UpperGridPos
-            gSpectra(12).LowerGridPos = LowerGridPos
+            gSpectra(gkExperimentalSPCNum).LeftGridPos = LeftGridPos
+            gSpectra(gkExperimentalSPCNum).RightGridPos = rightgridpos
+            gSpectra(gkExperimentalSPCNum).UpperGridPos = UpperGridPos
+            gSpectra(gkExperimentalSPCNum).LowerGridPos = LowerGridPos
         Else
             ' Derived spectra 8 and up each keep their own grid.
-            If (SPCNum > 7) Then
+            If (SPCNum > gkMaxNumOverlays) Then
                 'Set Calculated Spectra Values based on one of the base spectra
                 gSpectra(SPCNum).LeftGridPos = LeftGridPos
                 gSpectra(SPCNum).RightGridPos = rightgridpos
@@ -188,7 +188,7 @@ Module PRNTCHRT
             If (gDarkCorrectionOn) Then
             End If
 
-        ElseIf SPCNum < 8 Then  'Data Spectra
+        ElseIf SPCNum < gkDarkSPCNum Then  'Data Spectra
 
             If Not gProcessing Then
                 If gViewReflectanceOn Then
@@ -213,9 +213,9 @@ Module PRNTCHRT
                 ' The type label comes from spectrum 2: 1 is reflectance, 2 is raw data, and any
                 ' other value is reference.
                 Select Case gSpectra(2).SpectraType
-                    Case 1
+                    Case SPECTRADATATYPE.eReflectance
                         TypeString = "(Reflectance)"
-                    Case 2
+                    Case SPECTRADATATYPE.eRaw
                         TypeString = "(Raw Data)"
                     Case Else
                         TypeString = "(Reference)"
@@ -251,21 +251,21 @@ Module PRNTCHRT
                 End If
             End If
 
-        ElseIf SPCNum = 10 Then  'Ratio
+        ElseIf SPCNum = gkRatioSPCNum Then  'Ratio
             ' Spectra 10-16 each get a fixed printed title; other numbers leave gPrintedTitle as
             ' it was.
             gPrintedTitle = "Ratio"
-        ElseIf SPCNum = 11 Then  'Norm Diff
+        ElseIf SPCNum = gkNormDiffSPCNum Then  'Norm Diff
             gPrintedTitle = "Normalized Difference"
-        ElseIf SPCNum = 12 Then  'Exprimental Spectrum
+        ElseIf SPCNum = gkExperimentalSPCNum Then  'Exprimental Spectrum
             gPrintedTitle = "Experimental"
-        ElseIf SPCNum = 13 Then  'Dervative
+        ElseIf SPCNum = gkDerivativeSPCNum Then  'Dervative
             gPrintedTitle = "Derivative"
-        ElseIf SPCNum = 14 Then  'Integral
+        ElseIf SPCNum = gkIntegralSPCNum Then  'Integral
             gPrintedTitle = "Integral"
-        ElseIf SPCNum = 15 Then  'Average over selected peak region
+        ElseIf SPCNum = gkAverageSPCNum Then  'Average over selected peak region
             gPrintedTitle = "Average per bin"
-        ElseIf SPCNum = 16 Then
+        ElseIf SPCNum = gkDiagnosticsSPCNum Then
             gPrintedTitle = "Diagnostics"
         End If
 
@@ -295,7 +295,7 @@ Module PRNTCHRT
 
         'GET DATA OF INTEREST--RANGE OF X AREA CURRENTLY DISPLAYED
 
-        If (gZoomOn And (SPCNum < 8)) Then
+        If (gZoomOn And (SPCNum < gkDarkSPCNum)) Then
             ScreenMaxX = gHighWavelength
             ScreenMinX = gLowWavelength
         Else
@@ -437,7 +437,7 @@ Module PRNTCHRT
 
             ' Stops at the first grid line beyond the right grid edge.
             If ElementNumber <= gSpectra(SPCNum).RightGridPos Then
-                If (MDIForm1.DefInstance.miViewTS.Checked And gStampTime = -1) Or SPCNum < 10 Then
+                If (MDIForm1.DefInstance.miViewTS.Checked And gStampTime = -1) Or SPCNum < gkRatioSPCNum Then
                     ScaleHeight = CShort(Int(Len(Str(Int(gWaveArray(SPCNum, FirstPt)))) * LabelFont))
                     GridText = LTrim(Str(ChkInterval))
                 End If
@@ -605,7 +605,7 @@ Module PRNTCHRT
         On Error GoTo 0
 
         'THE DARK SPECTRUM CAN BE DISPLAYED IN CONJUNCTION TO OTHER SPECTRA
-        If SPCNum < 8 Then gMdiform1StartSPCNum = gStartSPCNum
+        If SPCNum < gkDarkSPCNum Then gMdiform1StartSPCNum = gStartSPCNum
 
         'THE FOLLOWING LINE OF CODE ASSURES THAT ONLY THE DATA ON THE DISPLAYED GRAPH
         'GET PLACED INTO THE PRINTER PROFILE STRING.
@@ -620,7 +620,7 @@ Module PRNTCHRT
         End If
 
         'DETERMINE WHETHER MULTIPLE SPECTRA ARE DISPLAYED
-        If SPCNum > 7 And SPCNum <> 12 Then
+        If SPCNum > gkMaxNumOverlays And SPCNum <> gkExperimentalSPCNum Then
             ' Derived spectra other than 12 are plotted alone.
             CompStartSPCNum = SPCNum
         Else
@@ -638,7 +638,7 @@ Module PRNTCHRT
         Dim I As Short
 
         If CompStartSPCNum > SPCNum Then
-            For I = CompStartSPCNum To 7
+            For I = CompStartSPCNum To gkMaxNumOverlays
             Next I
 
             'YAxis labeled in association to a SPECTRA M something like that

@@ -88,7 +88,7 @@ Partial Friend Class PrinterForm
             gStartSPCNum = gnSPCNum - gNumOverlays + 1
             'lower limit for first overlay spectrum 
             If gStartSPCNum < 0 Then gStartSPCNum = 0
-            gnOnFormX = 0
+            gnOnFormX = gkOnmdiform1
             'Initialize form location counter
             Call PRNTCHRT.PrinterShowSpectra(gnSPCNum, XLabel, gPageNum)
 
@@ -127,58 +127,58 @@ Partial Friend Class PrinterForm
         End If
         ' gSpectra slots 10 to 16 hold ratio, normalized difference, experimental, derivative,
         ' integral, average and diagnostics, printed in that order against a time axis.
-        If (DefInstance.RatioChk.CheckState And gSpectra(10).NumPoints > 0) Then
+        If (DefInstance.RatioChk.CheckState And gSpectra(gkRatioSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 10
+            PSpectraNum = gkRatioSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.NormDiffChk.CheckState And gSpectra(11).NumPoints > 0) Then
+        If (DefInstance.NormDiffChk.CheckState And gSpectra(gkNormDiffSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 11
+            PSpectraNum = gkNormDiffSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.ExperimentalChk.CheckState And gSpectra(12).NumPoints > 0) Then
+        If (DefInstance.ExperimentalChk.CheckState And gSpectra(gkExperimentalSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 12
+            PSpectraNum = gkExperimentalSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.DerivChk.CheckState And gSpectra(13).NumPoints > 0) Then
+        If (DefInstance.DerivChk.CheckState And gSpectra(gkDerivativeSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 13
+            PSpectraNum = gkDerivativeSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.IntegralChk.CheckState And gSpectra(14).NumPoints > 0) Then
+        If (DefInstance.IntegralChk.CheckState And gSpectra(gkIntegralSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 14
+            PSpectraNum = gkIntegralSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.AverageChk.CheckState And gSpectra(15).NumPoints > 0) Then
+        If (DefInstance.AverageChk.CheckState And gSpectra(gkAverageSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 15
+            PSpectraNum = gkAverageSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
         End If
-        If (DefInstance.DiagnosticsChk.CheckState And gSpectra(16).NumPoints > 0) Then
+        If (DefInstance.DiagnosticsChk.CheckState And gSpectra(gkDiagnosticsSPCNum).NumPoints > 0) Then
             gPageNum = gPageNum + 1
             XLabel = "Time"
-            PSpectraNum = 16
+            PSpectraNum = gkDiagnosticsSPCNum
             Call PRNTCHRT.PrinterShowSpectra(PSpectraNum, XLabel, gPageNum)
             If gPageNum / 2 <> gPageNum \ 2 Then
             End If
