@@ -32,12 +32,9 @@ Module CHART
 
             Dim minele, maxele, numele As Short
             Dim curele As Short
-            Dim cminele, lastmin As Short
-            Dim cmaxele, lastmax As Short
             Dim cMinY, Miny As Single
             Dim cMaxY, MaxY As Single
-            Dim tempy, gSingleScaleFactor, ty As Single
-            Dim tminele, tmaxele As Single 'minimum and maximum element in display range
+            Dim tempy As Single
             Dim wavdiff, MiX, MXX As Single
             Dim ttest As Boolean
             ' Zoom applies only to overlays 0 to 7; special spectra always use their full range.
@@ -362,9 +359,7 @@ Module CHART
     ''' </summary>
     Public Sub DrawDataOnChart(ByRef aGC As Graphics, ByRef aSPCNum As Short)
         Dim j As Short
-        Dim jj As Short
         Dim xinterval As Single
-        Dim px As Short
         Dim adjust As Single
         Dim plotwidth As Single
 
@@ -377,7 +372,6 @@ Module CHART
             Dim xleft As Short
             Dim startwave As Single
             Dim endwave As Single 'variables in to length (number of wavelength units)
-            Dim lengths As Single 'length of the displayed range (wavelength units)
             Dim numelements As Short 'number of elements to plot
 
             ' With no points the sub exits before drawing; the Finally block still disposes the
@@ -397,8 +391,6 @@ Module CHART
                 startwave = gSpectra(aSPCNum).MinX
                 endwave = gSpectra(aSPCNum).MaxX
             End If
-
-            lengths = endwave - startwave
 
             xleft = gSpectra(aSPCNum).LeftGridPos + xoffset
 
@@ -733,22 +725,17 @@ Module CHART
 
         Dim DrPen As Pen = New Pen(Color.Gray)
         Dim DrBrush As Brush = New SolidBrush(Color.Black)
-        Dim j As Short
         Dim interval As Single
         Dim frac As Single
         Dim martixint As Integer
-        Dim int_y As Single
         Dim startele As Short
         Dim xpos As Integer
         Dim powmatrix As Integer
         Dim pixloc As Integer
         Dim lastwave As Single
         Dim wavdiff As Single
-        Dim iTemp As Short
-        Dim charwidth As Single
         Dim startwave As Single
         Dim endwave As Single 'variables in to length (number of wavelength units)
-        Dim lengths As Single 'length variable outbound (number of elements)
         Dim cnumele As Short
         Dim loopcntr As Integer
 
@@ -898,7 +885,6 @@ Module CHART
                     aGC.DrawLine(DrPen, xpos, gSpectra(aSPCNum).UpperGridPos, xpos, gSpectra(aSPCNum).LowerGridPos) 'principle
 
                     'Puts Text under tick mark
-                    iTemp = Int(Len(Str(Int(gWaveArray(aSPCNum, startele)))) * charwidth)
                     'lessons learned: always convert to string when you comparing to a string.
                     Dim tstr As String = LTrim(CStr(Str(martixint)))
                     ' The label is centred under its tick.
@@ -945,11 +931,9 @@ Module CHART
     ''' through to scientific format.
     ''' </summary>
     Public Function Format4Places(ByRef InNum As Single) As String
-        Dim vb, outString As String
-        Dim tsinval As Single
-        tsinval = InNum
+        Dim vb As String
 
-        Select Case tsinval
+        Select Case InNum
 
             Case 0
                 vb = "0.0"
@@ -981,11 +965,10 @@ Module CHART
     ''' </summary>
     Public Sub LabelYAxis(ByRef aGC As Graphics, ByRef aSPCNum As Short)
 
-        Const xOffset As Integer = 5
         Dim DrBrush As Brush = New SolidBrush(Color.Black)
         Dim EraseBrush As Brush = New SolidBrush(pbSpectraChart.BackColor)
         Dim gridmaxy, gridminy As Single
-        Dim incr, ry As Single
+        Dim ry As Single
         Dim FontH As Short
 
         Try

@@ -76,14 +76,12 @@ Module FILEUTIL
     ''' is trimmed in place and trailing Chr(0) padding is removed from the name.
     ''' </summary>
     Sub MakePath(ByRef FileNameIn As String, ByRef FileNameOut As String, ByRef Prefix As String)
-        Dim Chk2Chars, aChar As String
+        Dim aChar As String
         Dim X As Short
         FileNameIn = LTrim(RTrim(FileNameIn))
-        Chk2Chars = Mid(FileNameIn, 2, 1)
-        aChar = Mid(FileNameIn, 1, 1)
         For X = 1 To Len(FileNameIn)
-            Chk2Chars = Mid(FileNameIn, Len(FileNameIn) - X + 1, 1)
-            If Chk2Chars = "\" Or Chk2Chars = ":" Then Exit For
+            aChar = Mid(FileNameIn, Len(FileNameIn) - X + 1, 1)
+            If aChar = "\" Or aChar = ":" Then Exit For
         Next X
         Prefix = Left(FileNameIn, Len(FileNameIn) - X + 1)
         FileNameOut = Right(FileNameIn, Len(FileNameIn) - Len(Prefix))
@@ -696,8 +694,6 @@ EndOfStartupSetup:
         If gColorOf.Text = 0 Then gColorOf.Text = 0
         If gColorOf.CHART_Lines = 0 Then gColorOf.CHART_Lines = gkGREY
         If gColorOf.Curve = 0 Then gColorOf.Curve = gkBLUE
-
-        K = CInt(gColorOf.Text)
 
     End Sub
 

@@ -1024,7 +1024,6 @@ Friend Module GraphUtils
         End If
 
         Dim i, j As Short
-        Dim datalabels As String
 
         ' rotate array elements
         If ArrayElementNum + 1 > 200 Then
@@ -1058,7 +1057,6 @@ Friend Module GraphUtils
             ' first retained sample.
             gSpectra(i).MinX = gWaveArray(i, 0)
         Next i
-        datalabels = "Time (s)"
 
     End Sub
 

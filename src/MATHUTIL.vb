@@ -148,13 +148,10 @@ Module MATHUTIL
     Public Function FindInterval(ByRef WaveNos As Single) As Single
         'determines the best interval for a grid line
         Dim Interval As Single
-        Dim WaveDiff As Single
-
-        WaveDiff = WaveNos
 
         ' Select Case takes the first match, so the small-range tests must stay first and the >
         ' tests must stay in descending order.
-        Select Case WaveDiff
+        Select Case WaveNos
             Case Is < 3
                 Interval = 0.25
             Case Is <= 10

@@ -583,8 +583,6 @@ Public Class MDIForm1
 #End Region
 
   Private Sub MDIForm1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Click
-    Dim testcode As Integer
-    testcode = 0
   End Sub
 
 #Region "Menu Click Events"
@@ -596,12 +594,8 @@ Public Class MDIForm1
   End Sub
 
   Private Sub miNextScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miNextScan.Click
-    Dim strTemp As String
-    Dim nTemp As Short
-    strTemp = ""
-    nTemp = Asc("N")        'this is scandata
     DefInstance.Show()
-    SelectRoutine(nTemp, strTemp)
+    SelectRoutine(Asc("N"), "")
     SetRawReflectanceAbsorbanceUI()
   End Sub
   Private Sub miControls_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miViewControls.Click
@@ -614,12 +608,8 @@ Public Class MDIForm1
     End If
   End Sub
   Private Sub miReferenceScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miReferenceScan.Click
-    Dim strTemp As String
-    Dim nTemp As Short
-    strTemp = ""
-    nTemp = Asc("R")        'this is ref
     DefInstance.Show()
-    SelectRoutine(nTemp, strTemp)
+    SelectRoutine(Asc("R"), "")
 
     miViewRaw.Checked = False
     miViewReflectance.Checked = False
@@ -647,12 +637,8 @@ Public Class MDIForm1
     btnToggleRawView.Text = "Raw Data On"
   End Sub
   Private Sub miDarkScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDarkScan.Click
-    Dim strTemp As String
-    Dim nTemp As Short
-    strTemp = ""
-    nTemp = Asc("D")        'this is dark
     DefInstance.Show()
-    SelectRoutine(nTemp, strTemp)
+    SelectRoutine(Asc("D"), "")
 
     miViewRaw.Checked = False
     miViewReflectance.Checked = False
@@ -679,11 +665,7 @@ Public Class MDIForm1
     btnToggleRawView.Text = "Raw Data On"
   End Sub
   Private Sub miOverlayScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miOverlayScan.Click
-    Dim strTemp As String
-    Dim nTemp As Short
-    strTemp = ""
-    nTemp = Asc("O")        'this is overlay
-    SelectRoutine(nTemp, strTemp)
+    SelectRoutine(Asc("O"), "")
     SetRawReflectanceAbsorbanceUI()
   End Sub
 
@@ -1037,11 +1019,7 @@ Public Class MDIForm1
   End Sub
 
   Private Sub miReadOverlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miReadOverlay.Click
-    Dim strTemp As String
-    Dim nTemp As Short
-    strTemp = ""
-    nTemp = Asc("L")        'this is read and overlay
-    SelectRoutine(nTemp, strTemp)
+    SelectRoutine(Asc("L"), "")
   End Sub
 
   Private Sub miAutoScan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miAutoScan.Click
@@ -1079,7 +1057,6 @@ Public Class MDIForm1
     '3) compute derivative, put in palce of current, move overlays down if present
     '4) compute deriv and save into spu 1 
     Dim nTemp, nStart, nEnd As Short
-    Dim n As Single
 
     Try
       ' Works on the current slot gnSPCNum and writes the derivative into slot 0, then switches
@@ -1125,7 +1102,7 @@ Public Class MDIForm1
         End If
 
         'now compute derivative of working spectra.
-        n = CalcDerivative(gnSPCNum, nStart, nEnd)
+        CalcDerivative(gnSPCNum, nStart, nEnd)
 
         gDerivArray(0) = gDerivArray(1)
         'and last point, which could cause problems if not computed
@@ -1342,8 +1319,6 @@ Public Class MDIForm1
   End Sub
 
   Private Sub SpectraChart_Click(ByVal sender As Object, ByVal e As System.EventArgs)
-    Dim testcode As Integer
-    testcode = 0
 
   End Sub
 
@@ -1801,7 +1776,6 @@ Public Class MDIForm1
   End Sub
 
   Private Sub miTopics_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miTopics.Click
-    Dim szCommand(128) As Byte
     'show help to initialize it 
     'HH_DISPLAY_TOPIC
     Try

@@ -24,13 +24,11 @@ Module PRNTCHRT
 		Dim PrevX, PrevY As Single
 		
 		'THEN:  SCALE X, Y AND DRAW themAT THE CURRENT POSITION
-		Dim LeftDataPos, TopDataPos As Short
+		Dim LeftDataPos As Short
 		Dim XScaleFactor As Single
-		Dim YScaleFactor As Single
 		Dim WorkingXScaleFactor As Single
 		Dim WorkingYScaleFactor As Single
 		Dim FirstDataPt As Short
-		Dim GridPointMinY, GridPointMaxY As Single
 		Dim ScreenMaxX, ScreenMinX, xRange As Single
 		Dim LeftOffset As Single
 		
@@ -280,17 +278,12 @@ Module PRNTCHRT
 		Dim XScaleFactor As Single
         Dim NumPts As Short
         Dim ElePCT As Single
-		Dim NumInterval As Short
 		Dim LastPt As Integer
-		Dim PtVar1 As Single
-		Dim ScreenLabel As Integer
-		Dim Element, NumGridLines, Element1 As Short
-		Dim Offset As Single
+		Dim Element As Short
 		Dim GridText As String
 		Dim LabelFont As Single
 		Dim FirstPt As Short
 
-        Dim mcRtRaw As Integer
 
 
         'GET DATA OF INTEREST--RANGE OF X AREA CURRENTLY DISPLAYED
@@ -499,7 +492,7 @@ Module PRNTCHRT
 	End Sub
 	
 	Public Sub WriteNumber(ByVal Valu As Object, ByVal GridMaxY As Object, ByVal GridMinY As Object)
-		Dim SPCStr, SPCUnitsString As String
+		Dim SPCStr As String
 		Dim SPCNum As Short
 		
 		SPCStr = ""
@@ -513,7 +506,7 @@ Module PRNTCHRT
     End Sub
 	
 	Public Sub PrinterPlace4(ByRef InNum As Single, ByRef InNumUnits As String)
-		Dim InStr, OutStr, SubStr, OutStr1 As String
+		Dim InStr, OutStr, OutStr1 As String
 		Dim StrLength As Short
 		Dim Spaces As Short
 		
