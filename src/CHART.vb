@@ -284,7 +284,7 @@ Module CHART
             zerolevel = gSpectra(aSPCNum).LowerGridPos + gSpectra(aSPCNum).GridMinY * gSpectra(aSPCNum).YScaleFactor
             ' The conversion must match the one in Autoscale so that the plotted values are the
             ' same ones the scale was computed from.
-            If CBool(gViewReflectanceOn = True And aSPCNum <= gkMaxNumOverlays) And Not (gSpectra(aSPCNum).ReflectanceOff) Then
+            If (gViewReflectanceOn = True And aSPCNum <= gkMaxNumOverlays) And Not (gSpectra(aSPCNum).ReflectanceOff) Then
                 'conversion from ratio or log ratio
                 For cNumele = 0 To gSpectra(aSPCNum).NumPoints - 1
 
@@ -886,7 +886,7 @@ Module CHART
 
                     'Puts Text under tick mark
                     'lessons learned: always convert to string when you comparing to a string.
-                    Dim tstr As String = LTrim(CStr(Str(martixint)))
+                    Dim tstr As String = LTrim(Str(martixint))
                     ' The label is centred under its tick.
                     aGC.DrawString(tstr, gVarFont, DrBrush, xpos - gGrfx.MeasureString(tstr, gVarFont).Width / 2, gSpectra(aSPCNum).LowerGridPos)
 

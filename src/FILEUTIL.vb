@@ -56,12 +56,12 @@ Module FILEUTIL
         ' collect characters in that same range. Scanning stops at position 80 or at the end of
         ' the string.
         Do While ((aChar < "-") Or (aChar > "9")) And (aPos < 80) And (aChar <> "")
-            aPos = CShort(aPos + 1)
+            aPos = aPos + 1
             aChar = Mid(aConfigString, aPos, 1)
         Loop
         Do While (aChar > ",") And (aChar < ":") And (aPos < 80) And (aChar <> "")
             aitem = aitem & aChar
-            aPos = CShort(aPos + 1)
+            aPos = aPos + 1
             aChar = Mid(aConfigString, aPos, 1)
         Loop
         ' Val reads the leading number of the token. An empty token gives 0, so missing values
@@ -171,7 +171,7 @@ ReadData:
                     If Asc(Mid(aTempStr, J, 1)) < 40 Then Exit For
                 Next J
                 gWaveArray(SPCNum, I) = CSng(Val(Left(aTempStr, J)))
-                J = CShort((J + 1))
+                J = J + 1
                 ' Drop J+1 characters: the number, its trailing space and the TAB. For example,
                 ' "400.0 <TAB>1234.5 <TAB>987.6" has its first control character at J=6, so seven
                 ' characters go and "1234.5 <TAB>987.6" is left. This relies on the "####.0 " and
@@ -189,7 +189,7 @@ ReadData:
                     temp = Val(strTemp)
                 End If
                 gDataArray(SPCNum, I) = CSng(temp)
-                J = CShort((J + 1))
+                J = J + 1
                 strTemp = Right(aTempStr, Len(aTempStr) - J) 'chop out second number
                 If strTemp = "0. " Then
                     temp = 0
@@ -203,7 +203,7 @@ ReadData:
                 ' A zero wavelength ends the data. Its row is written into index I, but it is not
                 ' counted in NumPoints.
                 If gWaveArray(SPCNum, I) = 0 Then Exit Do
-                I = CShort((I + 1))
+                I = I + 1
                 aTempStr = SR.ReadLine
             Loop
             ' NumPoints counts rows read before a blank line, the end of the file or a zero
@@ -229,7 +229,7 @@ ReadData:
             DebugLogWriteLine("ReadFile: " & ex.ToString, ETrace.eBreif)
             ' Inside the Catch, Err is filled from the caught exception. Error 70 is reported to
             ' the user as the file being held open elsewhere.
-            Msg = CStr(Err.Description)
+            Msg = Err.Description
             If Err.Number = 70 Then
                 sResponse = "The file" & Chr(13) & gSpectra(SPCNum).FileName & Chr(13) & "is already open, perhaps by another program."
             Else
@@ -786,37 +786,37 @@ EndOfStartupSetup:
             'prepare  index stuff if on
             If MDIForm1.DefInstance.miCalcRatio.Checked And gIndexVal.RatioNumerator <> 0 And gIndexVal.RatioDenominator <> 0 And Not IsNothing(gswRatio) Then
                 With gswRatio
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.Ratio))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Ratio))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcNDI.Checked And gIndexVal.NormDiffX <> 0 And gIndexVal.NormDiffY <> 0 And Not IsNothing(gswNormDif) Then
                 With gswNormDif
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.NormDiff))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.NormDiff))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcExper.Checked And Not IsNothing(gswExper) Then
                 With gswExper
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.Experimental))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Experimental))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDeriv.Checked And gIndexVal.Derivative <> 0 And Not IsNothing(gswDeriv) Then
                 With gswDeriv
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.DerivResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.DerivResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcIntegral.Checked And gIndexVal.Integral <> 0 And Not IsNothing(gswInteg) Then
                 With gswInteg
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.IntegralResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.IntegralResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcAverage.Checked And gIndexVal.Average <> 0 And Not IsNothing(gswAve) Then
                 With gswAve
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.AverageResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.AverageResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDiag.Checked And gVoltage <> 0 And Not IsNothing(gswDiag) Then
                 With gswDiag
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gVoltage))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gVoltage))
                 End With
             End If
 
@@ -910,37 +910,37 @@ EndOfStartupSetup:
             'prepare for index stuff if on
             If MDIForm1.DefInstance.miCalcRatio.Checked And gIndexVal.RatioNumerator <> 0 And gIndexVal.RatioDenominator <> 0 And Not IsNothing(gswRatio) Then
                 With gswRatio
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.Ratio))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Ratio))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcNDI.Checked And gIndexVal.NormDiffX <> 0 And gIndexVal.NormDiffY <> 0 And Not IsNothing(gswNormDif) Then
                 With gswNormDif
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.NormDiff))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.NormDiff))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcExper.Checked And Not IsNothing(gswExper) Then
                 With gswExper
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.Experimental))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Experimental))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDeriv.Checked And gIndexVal.Derivative <> 0 And Not IsNothing(gswDeriv) Then
                 With gswDeriv
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.DerivResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.DerivResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcIntegral.Checked And gIndexVal.Integral <> 0 And Not IsNothing(gswInteg) Then
                 With gswInteg
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.IntegralResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.IntegralResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcAverage.Checked And gIndexVal.Average <> 0 And Not IsNothing(gswAve) Then
                 With gswAve
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gIndexVal.AverageResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.AverageResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDiag.Checked And gVoltage <> 0 And Not IsNothing(gswDiag) Then
                 With gswDiag
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & CStr(TempWaveA) & " Secs  " & Format4Places(gVoltage))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gVoltage))
                 End With
             End If
             SW = New StreamWriter(gstrFileName, False, System.Text.Encoding.GetEncoding(1252))
@@ -1103,7 +1103,7 @@ EndOfStartupSetup:
             FormDim.Height = CShort(FormX.Height)
             FormDim.Width = CShort(FormX.Width)
         End If
-        SizeString = CStr(CleanInt(CShort(Int(FormDim.Top)))) & " " & CStr(CleanInt(CShort(Int(FormDim.Left_Pos)))) & " " & CStr(CleanInt(CShort(Int(FormDim.Height)))) & " " & CStr(CleanInt(CShort(Int(FormDim.Width)))) & " " & CStr(CleanInt(CShort(Int(state)))) & " "
+        SizeString = CleanInt(FormDim.Top) & " " & CleanInt(FormDim.Left_Pos) & " " & CleanInt(FormDim.Height) & " " & CleanInt(FormDim.Width) & " " & CleanInt(state) & " "
 
     End Function
 

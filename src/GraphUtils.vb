@@ -31,7 +31,7 @@ Friend Module GraphUtils
             ' When reflectance view is on for this spectrum, slot 17 is filled with sample divided
             ' by reference, and every index below reads slot 17 instead. A zero reference point
             ' gives 1. Example: sample 0.6 and reference 1.2 give 0.5.
-            If CBool(gViewReflectanceOn And Not gSpectra(gnSPCNum).ReflectanceOff) Then
+            If gViewReflectanceOn And Not gSpectra(gnSPCNum).ReflectanceOff Then
                 ' loop thru data and create ref array, calculate from original datapoints
                 For i = 0 To gSpectra(gnSPCNum).NumPoints - 1
                     If gRefArray(gnSPCNum, i) <> 0 Then
@@ -69,7 +69,7 @@ Friend Module GraphUtils
 
                 ' gUseAverage holds one switch per index: 0 for ratio, 1 for normalized
                 ' difference, 2 for experimental. Nonzero picks the band averages over the sums.
-                If CBool(gUseAverage(gkRatioIndex)) Then
+                If gUseAverage(gkRatioIndex) Then
                     SumResult = BandAveNumerator
                     Experimental = BandAveDenominator
                 Else
@@ -99,7 +99,7 @@ Friend Module GraphUtils
                 StartBand = CShort(gIndexVal.NormDiffY - 1)
                 BandSumNormDiffY = Integrate(StartBand, BandAveNormDiffY, SPCNum)
 
-                If CBool(gUseAverage(gkNormDiffIndex)) Then
+                If gUseAverage(gkNormDiffIndex) Then
                     BandSum1 = BandAveNormDiffX
                     BandSum2 = BandAveNormDiffY
                 Else
@@ -132,7 +132,7 @@ Friend Module GraphUtils
 
                 ' The four locals are reused here. The BandSum pair carries bands 1 and 2 and the
                 ' BandAve pair carries bands 3 and 4, whether sums or averages were chosen.
-                If CBool(gUseAverage(gkExperimentalIndex)) Then
+                If gUseAverage(gkExperimentalIndex) Then
                     BandSumNumerator = BandAve1
                     BandSumDenominator = BandAve2
                     BandAveNumerator = BandAve3
@@ -346,7 +346,7 @@ Friend Module GraphUtils
 
             ' Zoom limits apply only to slots below 8. Other charts use their own MinX and MaxX,
             ' which for index charts are elapsed times.
-            If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
+            If gZoomOn And (aSPC < gkDarkSPCNum) Then
                 rightx = gHighWavelength
                 leftx = gLowWavelength
             Else
@@ -369,14 +369,14 @@ Friend Module GraphUtils
                 NumPoints = NumPoints - 1
             End While
 
-            CalcWidth = CShort(NumPoints - dFirstNumber)
+            CalcWidth = NumPoints - dFirstNumber
             ' CalcWidth counts intervals, so a single visible point gives 0. Forcing 1 avoids
             ' dividing by zero.
             If CalcWidth = 0 Then
                 ' check if param is set incorrectly, then set to 1
                 CalcWidth = 1
             End If
-            gGridWidth = CShort(gSpectra(aSPC).RightGridPos - gSpectra(aSPC).LeftGridPos)
+            gGridWidth = gSpectra(aSPC).RightGridPos - gSpectra(aSPC).LeftGridPos
             DataSpacing = gGridWidth / CalcWidth
             zoom = dFirstNumber * DataSpacing
             findx = gSpectra(aSPC).LeftGridPos
@@ -431,7 +431,7 @@ Friend Module GraphUtils
                 Else
                     VoltageData = 1
                 End If
-                If CBool(gViewAbsorbanceOn) Then
+                If gViewAbsorbanceOn Then
                     If VoltageData > 0 Then
                         ' Absorbance is log10(1 / R). Example: R 0.1 shows 1. An R of zero or less
                         ' shows 0.
@@ -485,7 +485,7 @@ Friend Module GraphUtils
         If gSpectra(aSPC).NumPoints < 2 Then Exit Sub
 
         ' if there is zoom and not a summary chart
-        If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
+        If gZoomOn And (aSPC < gkDarkSPCNum) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -505,7 +505,7 @@ Friend Module GraphUtils
             NumPoints = NumPoints - 1
         End While
 
-        CalcWidth = CShort(NumPoints - dFirstNumber)
+        CalcWidth = NumPoints - dFirstNumber
         If CalcWidth = 0 Then
             ' check if param is set incorrectly, then set to 1
             CalcWidth = 1
@@ -525,18 +525,18 @@ Friend Module GraphUtils
         Select Case aKeyCode
 
             Case Keys.Left
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint - 1)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint - 1
             Case Keys.PageUp
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint - 20)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint - 20
             ' Up and Down step 20 points, the same as PageUp and PageDown.
             Case Keys.Up
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint - 20)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint - 20
             Case Keys.Right
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint + 1)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint + 1
             Case Keys.Next
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint + 20)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint + 20
             Case Keys.Down
-                gSpectra(aSPC).DatPoint = CShort(gSpectra(aSPC).DatPoint + 20)
+                gSpectra(aSPC).DatPoint = gSpectra(aSPC).DatPoint + 20
             Case Keys.Home
                 gSpectra(aSPC).DatPoint = dFirstNumber
             Case Keys.End
@@ -579,7 +579,7 @@ Friend Module GraphUtils
         If gSpectra(aSPC).NumPoints < 2 Then Exit Sub
 
         ' if there is zoom and not a summary chart
-        If CBool(gZoomOn And (aSPC < gkDarkSPCNum)) Then
+        If gZoomOn And (aSPC < gkDarkSPCNum) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -599,7 +599,7 @@ Friend Module GraphUtils
             NumPoints = NumPoints - 1
         End While
 
-        CalcWidth = CShort(NumPoints - dFirstNumber)
+        CalcWidth = NumPoints - dFirstNumber
         If CalcWidth = 0 Then
             ' check if param is set incorrectly, then set to 1
             CalcWidth = 1
@@ -617,7 +617,7 @@ Friend Module GraphUtils
         ' this is only true for mouse down or mouse move events
         If (aPos >= gSpectra(aSPC).LeftGridPos) And (aPos <= gSpectra(aSPC).RightGridPos) Then
             ' set pixel position by % of grid length
-            gGridWidth = CShort(gSpectra(aSPC).RightGridPos - gSpectra(aSPC).LeftGridPos)
+            gGridWidth = gSpectra(aSPC).RightGridPos - gSpectra(aSPC).LeftGridPos
             ' The fraction of the grid width picks the point, rounded by CShort. Example: grid 50
             ' to 550, aPos 300 and points 10 to 110 give 60. A position outside the grid leaves
             ' DatPoint as it was.
@@ -663,7 +663,7 @@ Friend Module GraphUtils
         Dim VoltageData As Single
         Dim ScreenString As String
 
-        If CBool(gZoomOn And (SPCNum < gkDarkSPCNum)) Then
+        If gZoomOn And (SPCNum < gkDarkSPCNum) Then
             rightx = gHighWavelength
             leftx = gLowWavelength
         Else
@@ -685,14 +685,14 @@ Friend Module GraphUtils
             NumPoints = NumPoints - 1
         End While
 
-        CalcWidth = CShort(NumPoints - dFirstNumber)
+        CalcWidth = NumPoints - dFirstNumber
         If CalcWidth = 0 Then
             ' check if param is set incorrectly, then set to 1
             CalcWidth = 1
         End If
 
         ' recalculate the pixel spacing for new spectra data
-        gGridWidth = CShort(gSpectra(SPCNum).RightGridPos - gSpectra(SPCNum).LeftGridPos)
+        gGridWidth = gSpectra(SPCNum).RightGridPos - gSpectra(SPCNum).LeftGridPos
         DataSpacing = gGridWidth / CalcWidth
 
         ' calculate the offset into the spectra if first point data is not displayed
@@ -745,13 +745,13 @@ Friend Module GraphUtils
         Select Case Inkey
 
             Case KEY_LEFT
-                gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint - 1)
+                gSpectra(SPCNum).DatPoint = gSpectra(SPCNum).DatPoint - 1
             Case KEY_RIGHT
-                gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint + 1)
+                gSpectra(SPCNum).DatPoint = gSpectra(SPCNum).DatPoint + 1
             Case KEY_PAGEUP
-                gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint - 20)
+                gSpectra(SPCNum).DatPoint = gSpectra(SPCNum).DatPoint - 20
             Case KEY_PAGEDOWN
-                gSpectra(SPCNum).DatPoint = CShort(gSpectra(SPCNum).DatPoint + 20)
+                gSpectra(SPCNum).DatPoint = gSpectra(SPCNum).DatPoint + 20
             Case KEY_HOME
                 gSpectra(SPCNum).DatPoint = dFirstNumber
             Case KEY_END
@@ -857,7 +857,7 @@ Friend Module GraphUtils
             Else
                 VoltageData = 1
             End If
-            If CBool(gViewAbsorbanceOn) Then
+            If gViewAbsorbanceOn Then
                 If VoltageData > 0 Then
                     VoltageData = LOG10(1 / VoltageData)
                 Else
@@ -964,8 +964,8 @@ Friend Module GraphUtils
             Case gkOnmdiform1
                 ' main chart open, so rotate using bounds main chart minumum, overlay chart maximum
                 If gStartSPCNum < gnSPCNum Then
-                    MinSPCNum = CShort(gStartSPCNum)
-                    MaxSPCNum = CShort(gnSPCNum)
+                    MinSPCNum = gStartSPCNum
+                    MaxSPCNum = gnSPCNum
                     RotateSPCNum(OldSPCNum, NewSPCNum, MinSPCNum, MaxSPCNum)
                 Else
                     ' Steps one slot down, wrapping below 0 to gNumOverlays. A result strictly
@@ -1027,7 +1027,7 @@ Friend Module GraphUtils
 
         ' rotate array elements
         If ArrayElementNum + 1 > 200 Then
-            ArrayElementNum = CShort(ArrayElementNum - 1)
+            ArrayElementNum = ArrayElementNum - 1
             For i = gStartSPCNum To aSPCNum
                 For j = 0 To ArrayElementNum - 1
                     gWaveArray(i, j) = gWaveArray(i, j + 1)

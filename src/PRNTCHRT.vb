@@ -69,7 +69,7 @@ Module PRNTCHRT
 			LastDataPt = LastDataPt - 1
 		Loop
 		
-		PrevDataPt = CShort(LastDataPt - FirstDataPt)
+		PrevDataPt = LastDataPt - FirstDataPt
 		
 		'Handle data retrieval error
 		If PrevDataPt = 0 Then PrevDataPt = 1
@@ -171,7 +171,7 @@ Module PRNTCHRT
         End If
 
         'Set Gridheight
-        gGridHeight = CShort(gSpectra(SPCNum).LowerGridPos - gSpectra(SPCNum).UpperGridPos)
+        gGridHeight = gSpectra(SPCNum).LowerGridPos - gSpectra(SPCNum).UpperGridPos
 
         'Detect 80%, 60%, 40% and 20% Grid Line Positions
         EightyPctPos = CShort(gSpectra(SPCNum).UpperGridPos + (gGridHeight * 0.19999999!))
@@ -298,7 +298,7 @@ Module PRNTCHRT
 
         ' Set before the point check, so the grid width is updated even when the routine exits
         ' early.
-        gGridWidth = CShort(gSpectra(SPCNum).RightGridPos - gSpectra(SPCNum).LeftGridPos)
+        gGridWidth = gSpectra(SPCNum).RightGridPos - gSpectra(SPCNum).LeftGridPos
 
         ' At least 2 points are needed, because the element estimates divide by the last minus the
         ' first wavelength.
@@ -331,7 +331,7 @@ Module PRNTCHRT
             End If
 
             Do While gWaveArray(SPCNum, gLowerEle) < ScreenMinX
-                gLowerEle = CShort(gLowerEle + 1)
+                gLowerEle = gLowerEle + 1
             Loop
 
         Else
@@ -350,14 +350,14 @@ Module PRNTCHRT
 
             ' A point within 0.4 below ScreenMaxX counts as reaching it.
             Do While gWaveArray(SPCNum, gUpperEle) < ScreenMaxX - 0.4
-                gUpperEle = CShort(gUpperEle + 1)
+                gUpperEle = gUpperEle + 1
             Loop
 
         Else
             gUpperEle = CShort(gSpectra(SPCNum).NumPoints - 1)
         End If
 
-        NumPts = CShort(gUpperEle - gLowerEle)
+        NumPts = gUpperEle - gLowerEle
 
 
         If xRange > 100000 Then xRange = 100000
@@ -370,7 +370,7 @@ Module PRNTCHRT
 
         FirstPt = 0
         Do While gWaveArray(SPCNum, FirstPt) < ScreenMinX
-            FirstPt = CShort(FirstPt + 1)
+            FirstPt = FirstPt + 1
         Loop
 
         ' First grid multiple above the first visible wavelength; 500 with interval 50 gives 11.
@@ -395,23 +395,23 @@ Module PRNTCHRT
             Do While gWaveArray(SPCNum, FirstPt) < ChkInterval And FirstPt < gSpectra(SPCNum).NumPoints - 1
                 ' Coarse search in strides of 40; on passing the end it steps back 39 and walks
                 ' one at a time.
-                FirstPt = CShort(FirstPt + 40)
+                FirstPt = FirstPt + 40
                 If FirstPt > gSpectra(SPCNum).NumPoints - 1 Then
-                    FirstPt = CShort(FirstPt - 39)
+                    FirstPt = FirstPt - 39
                     Do While gWaveArray(SPCNum, FirstPt) < ChkInterval And FirstPt < gSpectra(SPCNum).NumPoints - 1
-                        FirstPt = CShort(FirstPt + 1)
+                        FirstPt = FirstPt + 1
                     Loop
                 End If
             Loop
 
             ' Steps back by 7 while past the target, keeping the index above 7.
             Do While gWaveArray(SPCNum, FirstPt) > ChkInterval And FirstPt > 7
-                FirstPt = CShort(FirstPt - 7)
+                FirstPt = FirstPt - 7
             Loop
 
             ' Final walk by one with a 0.3 tolerance below the grid value.
             Do While gWaveArray(SPCNum, FirstPt) < ChkInterval - 0.3 And FirstPt < gSpectra(SPCNum).NumPoints - 1
-                FirstPt = CShort(FirstPt + 1)
+                FirstPt = FirstPt + 1
             Loop
 
             ' Fraction of the gap back to the previous point where the grid value falls; 499 and
@@ -465,7 +465,7 @@ Module PRNTCHRT
 		GridMaxYLabel = gSpectra(SPCNum).GridMaxY
 		
 		'Set Gridheight
-		gGridHeight = CShort(gSpectra(SPCNum).LowerGridPos - gSpectra(SPCNum).UpperGridPos)
+		gGridHeight = gSpectra(SPCNum).LowerGridPos - gSpectra(SPCNum).UpperGridPos
 		
 		'Detect 80%, 60%, 40% and 20% Grid Line Positions
 		EightyPctPos = CShort(gSpectra(SPCNum).UpperGridPos + (gGridHeight * 0.19999999!))
