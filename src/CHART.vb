@@ -479,7 +479,7 @@ Module CHART
         Dim FilePart As String = ""
         Dim DrPen As Pen = New Pen(Color.Blue)
         Dim DrBrush As Brush = New SolidBrush(Color.Black)
-        Dim tChartXPosStr As String = ""
+        Dim PathPart As String = ""
         Try
 
 
@@ -489,58 +489,56 @@ Module CHART
             ChartWidth = ChartWidthPct * pbSpectraChart.Width
             ChartHeight = ChartHeightPct * pbSpectraChart.Height
 
-            FILEUTIL.MakePath(gSpectra(aSPCNum).FileName, FilePart, tChartXPosStr)
+            FILEUTIL.MakePath(gSpectra(aSPCNum).FileName, FilePart, PathPart)
 
-            If tChartXPosStr = MyText And MyText <> "" Then
-                Mid(FilePart, Len(tChartXPosStr) - 1, 1) = ":" 'cut out the path if directory included
-            ElseIf tChartXPosStr <> "" Or FilePart <> "" Then
+            If PathPart = MyText And MyText <> "" Then
+                Mid(FilePart, Len(PathPart) - 1, 1) = ":" 'cut out the path if directory included
+            ElseIf PathPart <> "" Or FilePart <> "" Then
                 FilePart = "File: " & FilePart
 
             End If
 
-            Dim tChartYPos As Short = 0
             Dim TextHeight As Short = aGC.MeasureString("0", gVarFont).Height
 
             ' The left margin fits the widest Y label, " -0.000E+00"; the right margin fits three
             ' digits.
             Dim tLeftGridPos As Short = ChartXPos + aGC.MeasureString(" -0.000E+00", gVarFont).Width
             Dim tRightGridPos As Short = ChartXPos + ChartWidth - aGC.MeasureString("000", gVarFont).Width
-            ' BottomGridPos holds the smaller y, one text line below the chart top. TopGridPos
-            ' holds the larger y and leaves seven text lines below the grid for the X labels and
-            ' the settings block.
-            Dim BottomGridPos As Short = ChartYPos + TextHeight
-            Dim TopGridPos As Short
+            ' The upper grid edge is one text line below the chart top; the lower one leaves seven
+            ' text lines below the grid for the X labels and the settings block.
+            Dim tUpperGridPos As Short = ChartYPos + TextHeight
+            Dim tLowerGridPos As Short
             If gSpectra(aSPCNum).IntegrationTime > 0 Then
 
-                TopGridPos = (ChartYPos + ChartHeight) - 7 * TextHeight
+                tLowerGridPos = (ChartYPos + ChartHeight) - 7 * TextHeight
 
             Else
-                TopGridPos = (ChartYPos + ChartHeight) - 7 * TextHeight
+                tLowerGridPos = (ChartYPos + ChartHeight) - 7 * TextHeight
 
             End If
             ' Spectrum 12 also updates the layout of spectrum 11.
             If aSPCNum = gkExperimentalSPCNum Then 'experimental plot
                 gSpectra(gkNormDiffSPCNum).LeftGridPos = tLeftGridPos
                 gSpectra(gkNormDiffSPCNum).RightGridPos = tRightGridPos
-                gSpectra(gkNormDiffSPCNum).UpperGridPos = BottomGridPos
-                gSpectra(gkNormDiffSPCNum).LowerGridPos = TopGridPos
+                gSpectra(gkNormDiffSPCNum).UpperGridPos = tUpperGridPos
+                gSpectra(gkNormDiffSPCNum).LowerGridPos = tLowerGridPos
                 '-----
                 gSpectra(gkExperimentalSPCNum).LeftGridPos = tLeftGridPos
                 gSpectra(gkExperimentalSPCNum).RightGridPos = tRightGridPos
-                gSpectra(gkExperimentalSPCNum).UpperGridPos = BottomGridPos
-                gSpectra(gkExperimentalSPCNum).LowerGridPos = TopGridPos
+                gSpectra(gkExperimentalSPCNum).UpperGridPos = tUpperGridPos
+                gSpectra(gkExperimentalSPCNum).LowerGridPos = tLowerGridPos
             ElseIf aSPCNum > gkMaxNumOverlays Then 'remember RSltn and DevMean are not indexes.
                 gSpectra(aSPCNum).LeftGridPos = tLeftGridPos
                 gSpectra(aSPCNum).RightGridPos = tRightGridPos
-                gSpectra(aSPCNum).UpperGridPos = BottomGridPos
-                gSpectra(aSPCNum).LowerGridPos = TopGridPos
+                gSpectra(aSPCNum).UpperGridPos = tUpperGridPos
+                gSpectra(aSPCNum).LowerGridPos = tLowerGridPos
             Else 'update all with the same layout info
                 ' Overlays 0 to 7 and spectra 8 and 9 share one layout.
                 For ix As Short = 0 To gkRefSPCNum
                     gSpectra(ix).LeftGridPos = tLeftGridPos
                     gSpectra(ix).RightGridPos = tRightGridPos
-                    gSpectra(ix).UpperGridPos = BottomGridPos
-                    gSpectra(ix).LowerGridPos = TopGridPos
+                    gSpectra(ix).UpperGridPos = tUpperGridPos
+                    gSpectra(ix).LowerGridPos = tLowerGridPos
                 Next
             End If
             ' Example: height 300 and upper edge 20 put the 80% line at row 80, 60% at 140, 40% at
@@ -690,7 +688,7 @@ Module CHART
 
             End If
 
-            aGC.DrawRectangle(DrPen, tLeftGridPos, BottomGridPos, tRightGridPos - tLeftGridPos, TopGridPos - BottomGridPos)
+            aGC.DrawRectangle(DrPen, tLeftGridPos, tUpperGridPos, tRightGridPos - tLeftGridPos, tLowerGridPos - tUpperGridPos)
 
             '---Draw gray guidelines
             DrPen.Color = Color.Gray
@@ -727,10 +725,10 @@ Module CHART
         Dim DrBrush As Brush = New SolidBrush(Color.Black)
         Dim interval As Single
         Dim frac As Single
-        Dim martixint As Integer
+        Dim TickValue As Integer
         Dim startele As Short
         Dim xpos As Integer
-        Dim powmatrix As Integer
+        Dim LastTick As Integer
         Dim pixloc As Integer
         Dim lastwave As Single
         Dim wavdiff As Single
@@ -812,7 +810,7 @@ Module CHART
             interval = MATHUTIL.FindInterval(wavdiff)
 
             'set  lines with text centered
-            powmatrix = Int(endwave / interval) + 1
+            LastTick = Int(endwave / interval) + 1
 
             'adjust to the first value to display the on grid
             startele = 0
@@ -836,31 +834,31 @@ Module CHART
             If gWaveArray(aSPCNum, startele) = (loopcntr - 1) * interval Then
                 loopcntr = loopcntr - 1
             End If
-            While powmatrix > loopcntr
+            While LastTick > loopcntr
 
                 'Find and display axis label at this particular file location.
                 'from least wavelength to largest
 
-                martixint = loopcntr * interval
+                TickValue = loopcntr * interval
                 ' sets starting search point
-                While gWaveArray(aSPCNum, startele) < martixint And startele < gSpectra(aSPCNum).NumPoints - 1
+                While gWaveArray(aSPCNum, startele) < TickValue And startele < gSpectra(aSPCNum).NumPoints - 1
                     ' Searches in strides of 40, steps back by 7, then creeps forward by 1, with a
                     ' 0.3 tolerance below the tick value.
                     startele = startele + 40
                     If startele > gSpectra(aSPCNum).NumPoints - 1 Then
                         startele = startele - 39
 
-                        While gWaveArray(aSPCNum, startele) < martixint And startele < gSpectra(aSPCNum).NumPoints - 1
+                        While gWaveArray(aSPCNum, startele) < TickValue And startele < gSpectra(aSPCNum).NumPoints - 1
                             startele = startele + 1
                         End While
 
                     End If
 
                 End While
-                While gWaveArray(aSPCNum, startele) > martixint And startele > 7
+                While gWaveArray(aSPCNum, startele) > TickValue And startele > 7
                     startele = startele - 7
                 End While
-                While (gWaveArray(aSPCNum, startele) < martixint - 0.3) And startele < gSpectra(aSPCNum).NumPoints - 1
+                While (gWaveArray(aSPCNum, startele) < TickValue - 0.3) And startele < gSpectra(aSPCNum).NumPoints - 1
                     startele = startele + 1
                 End While
                 If startele <> 0 Then
@@ -871,7 +869,7 @@ Module CHART
                 If startele <> 0 And lastwave <> 0 Then
                     ' frac is the part of a step by which the element overshoots the tick. An
                     ' element at 401.5 with a step of 2 and a tick at 400 gives 0.75.
-                    frac = (gWaveArray(aSPCNum, startele) - martixint) / lastwave
+                    frac = (gWaveArray(aSPCNum, startele) - TickValue) / lastwave
                 Else
                     frac = 0
                 End If
@@ -886,7 +884,7 @@ Module CHART
 
                     'Puts Text under tick mark
                     'lessons learned: always convert to string when you comparing to a string.
-                    Dim tstr As String = LTrim(Str(martixint))
+                    Dim tstr As String = LTrim(Str(TickValue))
                     ' The label is centred under its tick.
                     aGC.DrawString(tstr, gVarFont, DrBrush, xpos - gGrfx.MeasureString(tstr, gVarFont).Width / 2, gSpectra(aSPCNum).LowerGridPos)
 
@@ -931,32 +929,32 @@ Module CHART
     ''' through to scientific format.
     ''' </summary>
     Public Function Format4Places(ByRef InNum As Single) As String
-        Dim vb As String
+        Dim strFormat As String
 
         Select Case InNum
 
             Case 0
-                vb = "0.0"
+                strFormat = "0.0"
             Case Is >= 10 ^ 5
-                vb = "#.###E+00"
+                strFormat = "#.###E+00"
             Case Is >= 10 ^ 3
-                vb = "######"
+                strFormat = "######"
             Case Is >= 10 ^ 2
-                vb = "###.###"
+                strFormat = "###.###"
             Case Is >= 10 ^ 1
-                vb = "##.####"
+                strFormat = "##.####"
             Case Is >= 10 ^ 0
-                vb = "#.#####"
+                strFormat = "#.#####"
             Case Is >= 10 ^ -1
-                vb = "#.#####"
+                strFormat = "#.#####"
             Case Is >= 10 ^ -3
-                vb = "#.#####"
+                strFormat = "#.#####"
             Case Else
 
-                vb = "#.###E+00"
+                strFormat = "#.###E+00"
 
         End Select
-        Return Format(InNum, vb)
+        Return Format(InNum, strFormat)
     End Function
 
     ''' <summary>

@@ -717,7 +717,7 @@ EndOfStartupSetup:
     ''' appends one line to each active index log.
     ''' </summary>
     Sub SaveAutoScan()
-        Dim K, TempWaveA As Short
+        Dim K, ElapsedSecs As Short
         Dim aMsg, aFilename As String
         Dim pathname As String
         Dim response As MsgBoxResult
@@ -781,42 +781,42 @@ EndOfStartupSetup:
             pathname = Right(gAutoSaveFilePath, 35)
             ' Elapsed seconds are rounded to the nearest whole second. For example, 12.6 becomes
             ' 13.
-            TempWaveA = CShort(Int((gElapsedTime + 0.5)))
+            ElapsedSecs = CShort(Int((gElapsedTime + 0.5)))
 
             'prepare  index stuff if on
             If MDIForm1.DefInstance.miCalcRatio.Checked And gIndexVal.RatioNumerator <> 0 And gIndexVal.RatioDenominator <> 0 And Not IsNothing(gswRatio) Then
                 With gswRatio
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Ratio))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.Ratio))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcNDI.Checked And gIndexVal.NormDiffX <> 0 And gIndexVal.NormDiffY <> 0 And Not IsNothing(gswNormDif) Then
                 With gswNormDif
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.NormDiff))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.NormDiff))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcExper.Checked And Not IsNothing(gswExper) Then
                 With gswExper
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Experimental))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.Experimental))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDeriv.Checked And gIndexVal.Derivative <> 0 And Not IsNothing(gswDeriv) Then
                 With gswDeriv
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.DerivResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.DerivResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcIntegral.Checked And gIndexVal.Integral <> 0 And Not IsNothing(gswInteg) Then
                 With gswInteg
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.IntegralResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.IntegralResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcAverage.Checked And gIndexVal.Average <> 0 And Not IsNothing(gswAve) Then
                 With gswAve
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.AverageResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.AverageResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDiag.Checked And gVoltage <> 0 And Not IsNothing(gswDiag) Then
                 With gswDiag
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gVoltage))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gVoltage))
                 End With
             End If
 
@@ -867,7 +867,7 @@ EndOfStartupSetup:
     End Sub
 
     Sub SaveFile(ByRef aSPCNum As Short)
-        Static K, TempWaveA As Short
+        Static K, ElapsedSecs As Short
         Static pathname, strComment, strLastFileName As String
         Dim aMsg As String
 
@@ -905,42 +905,42 @@ EndOfStartupSetup:
             End If
             gSpectra(aSPCNum).FileName = gstrFileName
             pathname = Right(gstrFileName, 35)
-            TempWaveA = CShort(Int((gElapsedTime + 0.5)))
+            ElapsedSecs = CShort(Int((gElapsedTime + 0.5)))
 
             'prepare for index stuff if on
             If MDIForm1.DefInstance.miCalcRatio.Checked And gIndexVal.RatioNumerator <> 0 And gIndexVal.RatioDenominator <> 0 And Not IsNothing(gswRatio) Then
                 With gswRatio
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Ratio))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.Ratio))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcNDI.Checked And gIndexVal.NormDiffX <> 0 And gIndexVal.NormDiffY <> 0 And Not IsNothing(gswNormDif) Then
                 With gswNormDif
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.NormDiff))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.NormDiff))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcExper.Checked And Not IsNothing(gswExper) Then
                 With gswExper
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.Experimental))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.Experimental))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDeriv.Checked And gIndexVal.Derivative <> 0 And Not IsNothing(gswDeriv) Then
                 With gswDeriv
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.DerivResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.DerivResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcIntegral.Checked And gIndexVal.Integral <> 0 And Not IsNothing(gswInteg) Then
                 With gswInteg
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.IntegralResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.IntegralResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcAverage.Checked And gIndexVal.Average <> 0 And Not IsNothing(gswAve) Then
                 With gswAve
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gIndexVal.AverageResult))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gIndexVal.AverageResult))
                 End With
             End If
             If MDIForm1.DefInstance.miCalcDiag.Checked And gVoltage <> 0 And Not IsNothing(gswDiag) Then
                 With gswDiag
-                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & TempWaveA & " Secs  " & Format4Places(gVoltage))
+                    .WriteLine(pathname & " " & DateString & " " & TimeString & " " & ElapsedSecs & " Secs  " & Format4Places(gVoltage))
                 End With
             End If
             SW = New StreamWriter(gstrFileName, False, System.Text.Encoding.GetEncoding(1252))

@@ -1,6 +1,4 @@
 Friend Module GraphUtils
-    Private Max As Single
-    Private Experimental As Single
 
     Public Sub CalculateIndexValues()
         'Change gStartSPCNum back to original value in calling main routine
@@ -13,8 +11,6 @@ Friend Module GraphUtils
             Dim BandAve1, BandAve2, BandAve3, BandAve4 As Single
             Dim BandSumNumerator, BandSumDenominator, BandAveNumerator, BandAveDenominator As Single
             Dim BandSumNormDiffX, BandSumNormDiffY, BandAveNormDiffX, BandAveNormDiffY As Single
-            ' This local Experimental hides the module-level field of the same name, so the module
-            ' field is never written here.
             Dim SumResult, Experimental, EndBand, TempData As Single
             Dim StartBand As Short
             Dim SPCNum As Short

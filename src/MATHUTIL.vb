@@ -82,7 +82,7 @@ Module MATHUTIL
 		
 		CalcDerivBand = CalcDerivative(SPCNum, WavSt, WavEnd)
 	End Function
-    Public Function DecToHex(ByRef Decimal_Renamed As Object) As Short
+    Public Function DecToHex(ByRef DecimalValue As Object) As Short
         '
         ' *** Function to convert a Positive Integer of less than 256 to
         ' *** a Hexadecimal represented by a BYTE
@@ -93,8 +93,8 @@ Module MATHUTIL
 
         ' Splits the value into its high and low hex digit and writes them as decimal tens and
         ' units. 87 gives 5 and 7, returned as 57.
-        BLock = Int(Decimal_Renamed / 16)
-        BDtail = Decimal_Renamed - BLock * 16
+        BLock = Int(DecimalValue / 16)
+        BDtail = DecimalValue - BLock * 16
         DecToHex = BLock * 10 + BDtail
 
     End Function
@@ -321,7 +321,7 @@ Module MATHUTIL
         Dim Start As Short
         Dim LogPt As Short
         Dim NumNonZero As Short
-        Dim Char_Renamed As Short
+        Dim CharCode As Short
         Dim Y As Single
 
         ValStr = Str(X)
@@ -342,11 +342,11 @@ Module MATHUTIL
 
             'moving three significant digits
             For CharPos = 1 To NumChar
-                Char_Renamed = CShort(Asc(Mid(ValStr, CharPos, 1)))
+                CharCode = CShort(Asc(Mid(ValStr, CharPos, 1)))
                 ' Before the first nonzero digit NumNonZero is 0, so only codes 49 to 57 (1 to 9)
                 ' count and leading zeros are skipped. After it, 0 to 9 count. The loop stops on
                 ' the third counted digit.
-                If Char_Renamed > 48 - NumNonZero And Char_Renamed < 58 Then
+                If CharCode > 48 - NumNonZero And CharCode < 58 Then
                     NumNonZero = 1
                     Start += 1
                     If Start > 2 Then Exit For

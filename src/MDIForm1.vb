@@ -459,7 +459,7 @@ Public Class MDIForm1
   Public Sub Shutter_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnShutter.Click
     Try
       Dim ByteArray() As Byte        'position 0 gets intens byte,1 gets the time info bytes
-      Dim strSPCPos As String
+      Dim strErr As String
       Try
         ByteArray = New Byte(0) {}      'only needs one byte for intensity
 
@@ -493,8 +493,8 @@ Public Class MDIForm1
           End If
         End If
       Catch ex As Exception
-        strSPCPos = String.Format("btnShutter_Click: Serial port err={0}", ex.Message)
-        Call DebugLogWriteLine(strSPCPos, ETrace.eBreif)
+        strErr = String.Format("btnShutter_Click: Serial port err={0}", ex.Message)
+        Call DebugLogWriteLine(strErr, ETrace.eBreif)
       End Try
     Finally
     End Try
@@ -507,41 +507,42 @@ Public Class MDIForm1
   End Sub
 
   ''' <summary>
-  ''' Drives auto scanning. With gAutoScanDelay zero it scans on every tick. Otherwise l30 holds the
-  ''' start time of the current cycle in seconds since midnight, and zero means "scan now and start
-  ''' a new cycle". Ticks in between only retune Timer1.Interval and return without scanning.
+  ''' Drives auto scanning. With gAutoScanDelay zero it scans on every tick. Otherwise CycleStart
+  ''' holds the start time of the current cycle in seconds since midnight, and zero means "scan now
+  ''' and start a new cycle". Ticks in between only retune Timer1.Interval and return without
+  ''' scanning.
   ''' </summary>
   Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
     'timer1 is used for auto scanning. It is off by default (set in form load event
     Dim fTime As Single
     ' Static, so it keeps its value across ticks; zero is the "no cycle running" marker that lets
     ' the tick fall through to the scan below.
-    Static l30 As Single
+    Static CycleStart As Single
     'changes: there is a change in behavior.
     '2nd change: always do a scan at the top of the minute, set marker.
     ' gAutoScanDelay contains the number in seconds to elapse.
-    ' l30 contains the time to start scanning, and must be a minute random, ie 30 seconds after the 1 minute mark
+    ' CycleStart contains the time to start scanning, and must be a minute random, ie 30 seconds after the 1 minute mark
 
     If gAutoScanDelay <> 0 Then
-      'time l30 is the number of seconds past noon, therefore must cope with midnight also.
+      'time CycleStart is the number of seconds past noon, therefore must cope with midnight also.
       'check Timer1.Interval and not gautoscandelay. 
-      If l30 = 0 Then
+      If CycleStart = 0 Then
         Dim lTimeStart As Double
         ' Busy-waits until the whole-second part of Timer changes, so each cycle starts on a
         ' second boundary. This blocks the UI thread for up to one second.
         lTimeStart = Int(DateAndTime.Timer)
-        '     waits till next second before setting l30
+        '     waits till next second before setting CycleStart
         Do While lTimeStart = Int(DateAndTime.Timer)
         Loop
 
-        l30 = DateAndTime.Timer
+        CycleStart = DateAndTime.Timer
       Else
         'fTime is the time in seconds since the 30 second mark
         fTime = DateAndTime.Timer
         'check for wrap, midnight
-        fTime = fTime - l30
+        fTime = fTime - CycleStart
         ' Timer restarts at zero at midnight, so a negative difference gets one day (86400 s)
-        ' added. Example: l30 = 86399, Timer = 4 gives -86395 + 86400 = 5 s elapsed.
+        ' added. Example: CycleStart = 86399, Timer = 4 gives -86395 + 86400 = 5 s elapsed.
         If fTime < 0 Then
           fTime = fTime + 86400
         End If
@@ -567,9 +568,9 @@ Public Class MDIForm1
           'if fTime is greater than gAutoScanDelay, it means it will occur on the next time
           Timer1.Interval = 1        'time is not this, its more
         End If
-        ' Clearing l30 makes the next tick take the l30 = 0 path: it waits for the second
-        ' boundary, restarts the cycle and then scans.
-        l30 = 0
+        ' Clearing CycleStart makes the next tick take the CycleStart = 0 path: it waits for the
+        ' second boundary, restarts the cycle and then scans.
+        CycleStart = 0
         Exit Sub
       End If
     End If
@@ -961,7 +962,7 @@ Public Class MDIForm1
   Private Sub miSetupShutter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miShutter.Click
     Try
       Dim ByteArray() As Byte        'position 0 gets intens byte,1 gets the time info bytes
-      Dim strSPCPos As String
+      Dim strErr As String
       Try
         ByteArray = New Byte(0) {}      'only needs one byte for intensity
 
@@ -994,8 +995,8 @@ Public Class MDIForm1
           End If
         End If
       Catch ex As Exception
-        strSPCPos = String.Format("miShutter_Click: Serial port err={0}", ex.Message)
-        Call DebugLogWriteLine(strSPCPos, ETrace.eBreif)
+        strErr = String.Format("miShutter_Click: Serial port err={0}", ex.Message)
+        Call DebugLogWriteLine(strErr, ETrace.eBreif)
       End Try
     Finally
     End Try
