@@ -103,20 +103,17 @@ Public Class AcquireTests
 
     <Fact>
     Public Sub AutoScanScansAndSavesUnderTheNextAutoSaveName()
-        gAutoSaveOn = -1
-        gUserSuppliedName = 0
-        gAutoSaveNamePrefix = "auto"
-        gAutoSaveIndex = 0
         Dim Saved As String = Path.Combine(gstrDefaultDataPath, "auto00001.spu")
-        Try
-            P.UI(Sub() Main.btnAutoScan.PerformClick())
-            Assert.True(Main.miAutoScan.Checked)
-            Assert.Equal(-1S, gStampTime)
-            P.WaitUntil(Function() File.Exists(Saved))
-        Finally
-            P.UI(Sub() Main.btnAutoScan.PerformClick())
-            gAutoSaveOn = 0
-        End Try
+        WithAutoSaveSeries("auto", Sub()
+                                       Try
+                                           P.UI(Sub() Main.btnAutoScan.PerformClick())
+                                           Assert.True(Main.miAutoScan.Checked)
+                                           Assert.Equal(-1S, gStampTime)
+                                           P.WaitUntil(Function() File.Exists(Saved))
+                                       Finally
+                                           P.UI(Sub() Main.btnAutoScan.PerformClick())
+                                       End Try
+                                   End Sub)
         Assert.False(Main.miAutoScan.Checked)
         Assert.Equal("AutoScan Off", Main.btnAutoScan.Text)
         Assert.Equal(256 + 10, File.ReadAllLines(Saved).Length)

@@ -65,16 +65,10 @@ Public Class IndexTests
             Assert.True(Item.Checked)
             Before(i) = gSpectra(10 + i).NumPoints
         Next
-        gAutoSaveOn = -1
-        gUserSuppliedName = 0
-        gAutoSaveNamePrefix = "index"
-        gAutoSaveIndex = 0
-        Try
-            P.UI(Sub() Main.miNextScan.PerformClick())
-            P.UI(Sub() Main.miNextScan.PerformClick())
-        Finally
-            gAutoSaveOn = 0
-        End Try
+        WithAutoSaveSeries("index", Sub()
+                                        P.UI(Sub() Main.miNextScan.PerformClick())
+                                        P.UI(Sub() Main.miNextScan.PerformClick())
+                                    End Sub)
         Assert.InRange(gIndexVal.Ratio, 0.1F, 0.99F)
         Assert.InRange(gIndexVal.NormDiff, -0.99F, -0.01F)
         For i As Integer = 0 To 6

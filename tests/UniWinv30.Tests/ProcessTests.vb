@@ -118,15 +118,7 @@ Public Class ProcessTests
     Public Sub DerivativeOfScanIsAutoSavedUnderTheNextAutoSaveName()
         P.AnswerFile(P.WriteSpu("slope.spu", Ramp(100, 5), Ramp(200, 0)))
         P.UI(Sub() Main.miReadData.PerformClick())
-        gAutoSaveOn = -1
-        gUserSuppliedName = 0
-        gAutoSaveNamePrefix = "deriv"
-        gAutoSaveIndex = 0
-        Try
-            P.UI(Sub() Main.miPDataDerivative.PerformClick())
-        Finally
-            gAutoSaveOn = 0
-        End Try
+        WithAutoSaveSeries("deriv", Sub() P.UI(Sub() Main.miPDataDerivative.PerformClick()))
         Assert.Equal(0.5F, gDataArray(0, 10), 4)
         Dim Saved() As String = File.ReadAllLines(Path.Combine(gstrDefaultDataPath, "deriv00001.spu"))
         Assert.Equal(10 + 20, Saved.Length)

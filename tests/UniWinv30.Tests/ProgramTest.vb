@@ -16,6 +16,22 @@ Public MustInherit Class ProgramTest
     End Property
 
     ''' <summary>
+    ''' Runs aSteps with auto save on, saving as the series aPrefix00001.spu, aPrefix00002.spu ...;
+    ''' auto save is off again afterwards.
+    ''' </summary>
+    Protected Sub WithAutoSaveSeries(ByVal aPrefix As String, ByVal aSteps As Action)
+        gAutoSaveOn = -1
+        gUserSuppliedName = 0
+        gAutoSaveNamePrefix = aPrefix
+        gAutoSaveIndex = 0
+        Try
+            aSteps()
+        Finally
+            gAutoSaveOn = 0
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Twenty values from aStart on in steps of aStep.
     ''' </summary>
     Protected Function Ramp(ByVal aStart As Single, ByVal aStep As Single) As Single()
